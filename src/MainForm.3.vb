@@ -1,0 +1,365 @@
+Imports System.IO
+Imports System.Xml
+Imports System.Runtime.InteropServices
+
+Partial Public NotInheritable Class MainForm
+    Inherits System.Windows.Forms.Form
+
+    Dim IncludeSubfolders As Boolean
+    Dim VideoDirectory As DirectoryInfo
+    Dim AudioDirectory As DirectoryInfo
+    Dim ImageDirectory As DirectoryInfo
+    Dim ImportDirectory As DirectoryInfo
+    Dim VideoSubDirectory As DirectoryInfo
+    Dim AudioSubDirectory As DirectoryInfo
+    Dim ImageSubDirectory As DirectoryInfo
+    Dim ExtraImageDirectory As DirectoryInfo
+
+    ''' <summary>
+    ''' shell32 ExtractIcon returns a native icon handle, or zero when the file has no icon at that
+    ''' index; the caller owns the handle.
+    ''' </summary>
+    <DllImport("shell32.dll", EntryPoint:="ExtractIcon")>
+    Private Shared Function ExtractIcon(ByVal hInstance As IntPtr, ByVal fileName As String, ByVal iconIndex As Integer) As IntPtr
+    End Function
+
+    ''' <summary>
+    ''' RunWorkerAsync throws InvalidOperationException if the worker is still busy from an earlier
+    ''' import.
+    ''' </summary>
+    Private Sub StartImportWorker(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        SetProgress(StringTable.GetString(-151324964), 0, StringTable.GetString(-151324950))
+        GetImportWorker().RunWorkerAsync()
+    End Sub
+
+    ''' <summary>
+    ''' Runs on the worker thread. The extension is lowercased before it is compared, e.g.
+    ''' "Clip.WAV" gives ".wav", so the table entries only match in lowercase. Files with any other
+    ''' extension are skipped without notice.
+    ''' </summary>
+    Private Sub ImportDroppedFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        For Each file As String In GetImportDialog().FileNames
+            Select Case CType(Path.GetExtension(file), String).ToLower
+                Case StringTable.GetString(-151324936), StringTable.GetString(-151325181)
+                    ' The destination keeps only the file name, e.g. "D:\in\a.avi" into "E:\Video"
+                    ' gives "E:\Video\a.avi". Two sources with the same name map to the same
+                    ' destination.
+                    GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
+                Case StringTable.GetString(-151325162)
+                    GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioDirectory.FullName, Path.GetFileName(file)), True))
+                Case StringTable.GetString(-151325159)
+                    GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageDirectory.FullName, Path.GetFileName(file)), True))
+            End Select
+        Next
+    End Sub
+
+    Private Sub ShowImportComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        SetProgress(StringTable.GetString(-151325140), 0, StringTable.GetString(-151325135))
+    End Sub
+
+    ''' <summary>
+    ''' All six lists are cleared first. When IncludeSubfolders is False, the subfolder lists
+    ''' therefore stay empty rather than stale.
+    ''' </summary>
+    Private Sub RefreshMediaLists()
+        GetHistoryListView().Items.Clear()
+        GetLibraryListView().Items.Clear()
+        GetRecentListView().Items.Clear()
+        GetQueueListView().Items.Clear()
+        GetArchiveListView().Items.Clear()
+        GetTrashListView().Items.Clear()
+
+        Dim mediaFile As FileInfo
+        ' GetFiles searches only the top directory. It throws if the folder is missing, which
+        ' stops the whole refresh.
+        For Each mediaFile In VideoDirectory.GetFiles(StringTable.GetString(-151325116))
+            ' Column 1 holds the full path, which every play, copy, delete and drag handler reads.
+            ' Image index 0, 1 or 2 marks the media type.
+            GetHistoryListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+        Next
+        For Each mediaFile In VideoDirectory.GetFiles(StringTable.GetString(-151325112))
+            GetHistoryListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+        Next
+        For Each mediaFile In AudioDirectory.GetFiles(StringTable.GetString(-151325092))
+            GetLibraryListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
+        Next
+        For Each mediaFile In ImageDirectory.GetFiles(StringTable.GetString(-151325088))
+            GetRecentListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
+        Next
+        If IncludeSubfolders = True Then
+            For Each mediaFile In VideoSubDirectory.GetFiles(StringTable.GetString(-151325116))
+                GetQueueListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+            Next
+            For Each mediaFile In VideoSubDirectory.GetFiles(StringTable.GetString(-151325112))
+                GetQueueListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+            Next
+            For Each mediaFile In AudioSubDirectory.GetFiles(StringTable.GetString(-151325092))
+                GetArchiveListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
+            Next
+            For Each mediaFile In ImageSubDirectory.GetFiles(StringTable.GetString(-151325088))
+                GetTrashListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
+            Next
+        End If
+    End Sub
+
+
+    ' ================ CONTEXT MENUS ================ 
+
+    Private Sub AddSelectedToPlaylist(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        ' The playlist is cleared first, so the selection replaces it rather than adding to it.
+        GetMediaPlayer().currentPlaylist.clear()
+        For Each itm As ListViewItem In selection.SelectedItems
+            GetMediaPlayer().currentPlaylist.appendItem(GetMediaPlayer().newMedia(itm.SubItems(1).Text))
+        Next
+    End Sub
+
+    Private Sub AddAllItemsToPlaylist(sender As Object, e As System.EventArgs)
+        GetMediaPlayer().currentPlaylist.clear()
+        ' sender must expose the property named by this entry, and it must yield ListViewItem
+        ' objects; otherwise the late-bound call fails at run time.
+        For Each itm As ListViewItem In CallByName(sender, StringTable.GetString(-151325024), CallType.Get)
+            GetMediaPlayer().currentPlaylist.appendItem(GetMediaPlayer().newMedia(itm.SubItems(1).Text))
+        Next
+    End Sub
+
+    Private Sub CopySelectedToSubfolders(sender As Object, e As System.EventArgs)
+        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        ' Selections from any list other than the three main lists enqueue nothing.
+        For Each itm As ListViewItem In selection.SelectedItems
+            If selection Is GetHistoryListView() Then
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is GetLibraryListView() Then
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is GetRecentListView() Then
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            End If
+        Next
+    End Sub
+
+    Private Sub CopySelectedToMainFolders(sender As Object, e As System.EventArgs)
+        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        For Each itm As ListViewItem In selection.SelectedItems
+            If selection Is GetQueueListView() Then
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is GetArchiveListView() Then
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is GetTrashListView() Then
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            End If
+        Next
+    End Sub
+
+    Private Sub DeleteSelectedFiles(sender As Object, e As System.EventArgs)
+        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        For Each itm As ListViewItem In selection.SelectedItems
+            ' File.Delete does not throw for a missing file, but it does throw for one that is
+            ' locked. The lists are not refreshed here.
+            File.Delete(itm.SubItems(1).Text)
+        Next
+        ' The playlist may still point at the deleted paths, so it is emptied.
+        GetMediaPlayer().currentPlaylist.clear()
+    End Sub
+
+    Private Sub DeleteOnKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+        'Referenced when KeyDown Event (eg: Delete Key)
+        If e.KeyCode = Keys.Delete Then
+            ' Deletes every item the property yields, with no confirmation step.
+            For Each itm As ListViewItem In CallByName(sender, StringTable.GetString(-151325024), CallType.Get)
+                File.Delete(itm.SubItems(1).Text)
+            Next
+            GetMediaPlayer().currentPlaylist.clear()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Drags from the three main lists use the formats that UpdateSecondListDragEffect and
+    ''' DropIntoSubfolders test, so main items can only be dropped on the subfolder side. The keys
+    ''' must match exactly or drops are refused.
+    ''' </summary>
+    Private Sub BeginItemDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+        Dim paths As List(Of String) = New List(Of String)()
+        For Each itm As ListViewItem In list.SelectedItems
+            paths.Add(itm.SubItems(1).Text)
+        Next
+        If list Is GetHistoryListView() Then
+            list.DoDragDrop(New DataObject(StringTable.GetString(-151325068), paths), DragDropEffects.Copy)
+        ElseIf list Is GetLibraryListView() Then
+            list.DoDragDrop(New DataObject(StringTable.GetString(-151325062), paths), DragDropEffects.Copy)
+        ElseIf list Is GetRecentListView() Then
+            list.DoDragDrop(New DataObject(StringTable.GetString(-151325303), paths), DragDropEffects.Copy)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Only the first format found counts, and it also switches the visible tab to the one that
+    ''' will receive the files. Any other data, including Explorer file drops, gets
+    ''' DragDropEffects.None.
+    ''' </summary>
+    Private Sub UpdateDragEffect(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+        If e.Data.GetDataPresent(StringTable.GetString(-151325288)) Then
+            GetFirstTabControl().SelectedTab = GetSecondTabPage()
+            e.Effect = DragDropEffects.Copy
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325271)) Then
+            GetFirstTabControl().SelectedTab = GetFirstTabPage()
+            e.Effect = DragDropEffects.Copy
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325253)) Then
+            GetFirstTabControl().SelectedTab = GetThirdTabPage()
+            e.Effect = DragDropEffects.Copy
+        Else
+            e.Effect = DragDropEffects.None
+        End If
+    End Sub
+
+    Private Sub DropIntoMainFolders(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+        If e.Data.GetDataPresent(StringTable.GetString(-151325288)) Then
+            ' GetData is late-bound here and yields the List(Of String) built in BeginItemDrag or
+            ' BeginSecondListDrag.
+            For Each file As String In e.Data.GetData(StringTable.GetString(-151325288))
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
+            Next
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325271)) Then
+            For Each file As String In e.Data.GetData(StringTable.GetString(-151325271))
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioDirectory.FullName, Path.GetFileName(file)), True))
+            Next
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325253)) Then
+            For Each file As String In e.Data.GetData(StringTable.GetString(-151325253))
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageDirectory.FullName, Path.GetFileName(file)), True))
+            Next
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Mirror of BeginItemDrag. These formats are the ones UpdateDragEffect and DropIntoMainFolders
+    ''' accept.
+    ''' </summary>
+    Private Sub BeginSecondListDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+        Dim paths As List(Of String) = New List(Of String)()
+        For Each itm As ListViewItem In list.SelectedItems
+            paths.Add(itm.SubItems(1).Text)
+        Next
+        If list Is GetQueueListView() Then
+            list.DoDragDrop(New DataObject(StringTable.GetString(-151325288), paths), DragDropEffects.Copy)
+        ElseIf list Is GetArchiveListView() Then
+            list.DoDragDrop(New DataObject(StringTable.GetString(-151325271), paths), DragDropEffects.Copy)
+        ElseIf list Is GetTrashListView() Then
+            list.DoDragDrop(New DataObject(StringTable.GetString(-151325253), paths), DragDropEffects.Copy)
+        End If
+    End Sub
+
+    Private Sub UpdateSecondListDragEffect(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+        If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
+            GetSecondTabControl().SelectedTab = GetFourthTabPage()
+            e.Effect = DragDropEffects.Copy
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325062)) Then
+            GetSecondTabControl().SelectedTab = GetFifthTabPage()
+            e.Effect = DragDropEffects.Copy
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325303)) Then
+            GetSecondTabControl().SelectedTab = GetThirdTabPage2()
+            e.Effect = DragDropEffects.Copy
+        Else
+            e.Effect = DragDropEffects.None
+        End If
+    End Sub
+
+    Private Sub DropIntoSubfolders(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+        If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
+            For Each file As String In e.Data.GetData(StringTable.GetString(-151325068))
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(file)), True))
+            Next
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325062)) Then
+            For Each file As String In e.Data.GetData(StringTable.GetString(-151325062))
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(file)), True))
+            Next
+        ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325303)) Then
+            For Each file As String In e.Data.GetData(StringTable.GetString(-151325303))
+                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(file)), True))
+            Next
+        End If
+    End Sub
+
+    Private Sub LoadPlaylistXml()
+        Dim booXMLSettings As New XmlDocument()
+        ' With no resolver, external DTDs and entities in the file are not fetched.
+        booXMLSettings.XmlResolver = Nothing
+        booXMLSettings.Load(StringTable.GetString(-151325227))
+        Dim intPathLinkRead As XmlNodeList = booXMLSettings.SelectNodes(StringTable.GetString(-151325209))
+        Dim intPathLinkDevRead As XmlNodeList = booXMLSettings.SelectNodes(StringTable.GetString(-151325420))
+
+        Dim intPathVariable As XmlNode
+        Dim intPathDevVariable As XmlNode
+
+        For Each intPathVariable In intPathLinkRead
+            ' Location paths are de-duplicated, but device rows are not, so calling this again
+            ' appends the same devices twice.
+            If Not (GetLocationComboBox().Items.Contains(intPathVariable.InnerText)) Then
+                GetLocationComboBox().Items.Add(intPathVariable.InnerText)
+            End If
+        Next
+
+        For Each intPathDevVariable In intPathLinkDevRead
+            ' Each device node must have both child nodes. SelectSingleNode returns Nothing when
+            ' one is missing, and .InnerText then throws.
+            GetDeviceListView().Items.Add(New ListViewItem(New String() {intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325392)).InnerText, intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325381)).InnerText}))
+        Next
+
+    End Sub
+
+
+    Private Sub ValidateTabVisibility(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        ' The menu opens only when the chained properties of sender give a nonzero count.
+        ' Otherwise Opening is cancelled, so it never shows for an empty selection.
+        If Not (CallByName(CallByName(CallByName(sender, StringTable.GetString(-151324996), CallType.Get), StringTable.GetString(-151325024), CallType.Get), StringTable.GetString(-151324984), CallType.Get) = 0) Then
+            ' Sources other than these two lists keep whatever item visibility was set last time.
+            If CallByName(sender, StringTable.GetString(-151324996), CallType.Get) Is GetMainListView() Then
+                GetDeleteMenuItem().Visible = True
+                GetRenameMenuItem().Visible = False
+            ElseIf CallByName(sender, StringTable.GetString(-151324996), CallType.Get) Is GetSideListView() Then
+                GetDeleteMenuItem().Visible = False
+                GetRenameMenuItem().Visible = True
+            End If
+        Else
+            e.Cancel = True
+        End If
+    End Sub
+
+    Private Sub ShowImportDialog(ByVal sender As Object, ByVal e As System.EventArgs)
+        GetSecondImportDialog().ShowDialog()
+    End Sub
+
+    Private Sub StartSecondImportWorker(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+        SetProgress(StringTable.GetString(-151325365), 0, StringTable.GetString(-151324950))
+        GetSecondImportWorker().RunWorkerAsync()
+    End Sub
+
+    Private Sub ImportSelectedFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        For Each file As String In GetSecondImportDialog().FileNames
+            ' Every chosen file goes to ImportDirectory whatever its extension.
+            GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImportDirectory.FullName, Path.GetFileName(file)), True))
+        Next
+    End Sub
+
+    Private Sub ShowSecondImportComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        SetProgress(StringTable.GetString(-151325140), 0, StringTable.GetString(-151325135))
+    End Sub
+
+    Private Sub RefreshImageList()
+        ' Images are cleared along with both views, so every entry is reloaded through
+        ' LoadZipEntry on each refresh.
+        GetSmallImages().Images.Clear()
+        GetMainListView().Items.Clear()
+        GetSideListView().Items.Clear()
+
+        For Each imageFile As FileInfo In ImportDirectory.GetFiles(StringTable.GetString(-151325336))
+            ' The method on Items is called late-bound with whatever LoadZipEntry returns, so its
+            ' type must suit that method.
+            CallByName(GetMainListView().Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
+        Next
+        If IncludeSubfolders Then
+            For Each imageFile As FileInfo In ExtraImageDirectory.GetFiles(StringTable.GetString(-151325336))
+                CallByName(GetSideListView().Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
+            Next
+        End If
+    End Sub
+
+End Class
