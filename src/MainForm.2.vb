@@ -7,43 +7,43 @@ Partial Public NotInheritable Class MainForm
     ''' from the old one.
     ''' </summary>
     Friend WithEvents SetFirstTabPage As TabPage
-    Friend WithEvents SetSecondTabPage2 As TabPage
+    Friend WithEvents GetFifthTabPage As TabPage
     Friend WithEvents GetThirdTabPage2 As TabPage
     Friend WithEvents GetImportDialog As OpenFileDialog
     Friend WithEvents GetNodeTree As TreeView
     Friend WithEvents GetSecondNodeTree As TreeView
     Friend WithEvents GetTreeGroup As GroupBox
-    Friend WithEvents GetEditorControl As HostedPanel
-    Friend WithEvents GetPreviewControl As HostedPanel
-    Friend WithEvents GetOutputControl As HostedPanel
-    Friend WithEvents GetInputControl As HostedPanel
-    Friend WithEvents GetFilterControl As HostedPanel
-    Friend WithEvents GetSearchControl As HostedPanel
+    Friend WithEvents GetInfoPanel As HostedPanel
+    Friend WithEvents GetTabOneControlA As HostedPanel
+    Friend WithEvents GetTabOneControlB As HostedPanel
+    Friend WithEvents GetTabOneControlC As HostedPanel
+    Friend WithEvents GetTabThreeControl As HostedPanel
+    Friend WithEvents GetTabFiveControl As HostedPanel
     ''' <summary>
     ''' DoWork on these workers runs on a thread-pool thread, so it must not touch this form's
     ''' controls. ProgressChanged and RunWorkerCompleted come back on the UI thread only when
     ''' RunWorkerAsync is called from that thread.
     ''' </summary>
-    Friend WithEvents SetLoadWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents GetSecondImportWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents GetSaveWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents GetOptionsGroup As GroupBox
     Friend WithEvents GetDetailsGroup As GroupBox
     Friend WithEvents GetActionsGroup As GroupBox
-    Friend WithEvents GetSortComboBox As ComboBox
+    Friend WithEvents GetLocationComboBox As ComboBox
     Friend WithEvents GetOpenButton As Button
     Friend WithEvents SaveButton As Button
     Friend WithEvents GetRefreshButton As Button
     Friend WithEvents GetListGroup As GroupBox
     Friend WithEvents GetMainListView As ListView
-    Friend WithEvents SetExportDialog As OpenFileDialog
-    Friend WithEvents SetImportWorker As System.ComponentModel.BackgroundWorker
+    Friend WithEvents GetSecondImportDialog As OpenFileDialog
+    Friend WithEvents GetImportWorker As System.ComponentModel.BackgroundWorker
     Friend WithEvents GetSideGroup As GroupBox
     Friend WithEvents GetSideListView As ListView
     Friend WithEvents GetNameColumn As ColumnHeader
     Friend WithEvents GetSizeColumn As ColumnHeader
     Friend WithEvents GetSmallImages As ImageList
     Friend WithEvents GetRecentListView As ListView
-    Friend WithEvents SetFavoriteListView As ListView
+    Friend WithEvents GetLibraryListView As ListView
     Friend WithEvents GetHistoryListView As ListView
     Friend WithEvents GetQueueListView As ListView
     Friend WithEvents GetArchiveListView As ListView
@@ -60,6 +60,12 @@ Partial Public NotInheritable Class MainForm
     Friend WithEvents GetPasteMenuItem As ToolStripMenuItem
     Friend WithEvents GetDateColumn As ColumnHeader
     Friend WithEvents GetTypeColumn As ColumnHeader
-    Friend WithEvents StatusBar As StatusStrip
+    Friend WithEvents GetLowerToolStrip As StatusStrip
+    Friend WithEvents GetUpperToolStrip As ToolStrip
+    Friend WithEvents GetStatusLabel As ToolStripStatusLabel
+    Friend WithEvents GetProgressBar As ToolStripProgressBar
+    Friend WithEvents GetSerialPort As System.IO.Ports.SerialPort
+    Friend WithEvents GetDeviceListView As ListView
+    Friend WithEvents GetTransferForm As TransferForm
 
 End Class

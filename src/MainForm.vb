@@ -72,14 +72,14 @@ Partial Public NotInheritable Class MainForm
     ''' This is an ActiveX wrapper, so it must be created and called on the form's STA UI thread,
     ''' never from DoWork.
     ''' </summary>
-    Friend WithEvents MediaPlayer As AxWMPLib.AxWindowsMediaPlayer
+    Friend WithEvents GetMediaPlayer As AxWMPLib.AxWindowsMediaPlayer
     Friend WithEvents EighthGroupBox As GroupBox
-    Friend WithEvents FirstTabControl As TabControl
-    Friend WithEvents FirstTabPage2 As TabPage
-    Friend WithEvents SecondTabPage As TabPage
-    Friend WithEvents ThirdTabPage2 As TabPage
+    Friend WithEvents GetFirstTabControl As TabControl
+    Friend WithEvents GetFirstTabPage As TabPage
+    Friend WithEvents GetSecondTabPage As TabPage
+    Friend WithEvents GetThirdTabPage As TabPage
     Friend WithEvents NinthGroupBox As GroupBox
-    Friend WithEvents TenthGroupBox As GroupBox
-    Friend WithEvents SecondTabControl As TabControl
-    Friend WithEvents FourthTabPage As TabPage
+    Friend WithEvents GetTenthGroupBox As GroupBox
+    Friend WithEvents GetSecondTabControl As TabControl
+    Friend WithEvents GetFourthTabPage As TabPage
 End Class
