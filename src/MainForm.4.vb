@@ -11,14 +11,6 @@ Partial Public NotInheritable Class MainForm
     Private _stream As System.Net.Sockets.NetworkStream
     Private _driveFolderFour As System.IO.DirectoryInfo
 
-#Region " Import Resources "
-
-    <System.Runtime.InteropServices.DllImport("shell32.dll", EntryPoint:="ExtractIcon")>
-    Private Shared Function ExtractIcon(ByVal hInst As IntPtr, ByVal sIconFPath As String, ByVal lIconIndex As Integer) As IntPtr
-    End Function
-
-#End Region
-
 #Region " Packages "
 
 #Region " Load Package "
@@ -92,13 +84,13 @@ Partial Public NotInheritable Class MainForm
     Private Sub CopySelectedToLocal(ByVal sender As Object, ByVal e As EventArgs)
         For Each item As ListViewItem In Me.GetSideListView().SelectedItems
             ' The copy keeps the source file name inside the import folder.
-            Call Me.GetTransferPanel().Transfers.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
+            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
         Next
     End Sub
 
     Private Sub CopySelectedToRemote(ByVal sender As Object, ByVal e As EventArgs)
         For Each item As ListViewItem In Me.GetMainListView().SelectedItems
-            Call Me.GetTransferPanel().Transfers.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
+            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
         Next
     End Sub
 
@@ -153,7 +145,7 @@ Partial Public NotInheritable Class MainForm
         ' The payload is the List(Of String) placed by the drag source, enumerated as plain paths.
         For Each t In CType(e.Data.GetData(StringTable.GetString(-151325652)), IEnumerable)
             Dim path As String = CStr(t)
-            Call Me.GetTransferPanel().Transfers.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(path)), True))
+            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
 
@@ -177,7 +169,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub DropIntoRemote(ByVal sender As Object, ByVal e As DragEventArgs)
         For Each t In CType(e.Data.GetData(StringTable.GetString(-151325668)), IEnumerable)
             Dim path As String = CStr(t)
-            Call Me.GetTransferPanel().Transfers.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(path)), True))
+            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
 
@@ -224,6 +216,15 @@ Partial Public NotInheritable Class MainForm
         Me.RefreshFolderLists()
         Me.RefreshMediaLists()
         Me.RefreshImageList()
+    End Sub
+
+    Private Sub RefreshFolderLists()
+        Me.GetNodeTree().Nodes.Clear()
+        If Me.IncludeSubfolders Then
+            For Each folder As IO.DirectoryInfo In Me._driveFolderFour.GetDirectories()
+                Me.GetNodeTree().Nodes.Add(folder.Name)
+            Next
+        End If
     End Sub
 
 #End Region
@@ -363,7 +364,7 @@ Partial Public NotInheritable Class MainForm
                 ' entry to that call.
                 Call Me.CopyDirectoryRecursive(entry, target & IO.Path.GetFileName(entry))
             Else
-                Call Me.GetTransferPanel().Transfers.Enqueue(New FileTransfer(entry, target & IO.Path.GetFileName(entry), True))
+                Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(entry, target & IO.Path.GetFileName(entry), True))
                 ' Each queued file adds 100 \ entries.Length with integer division. With 4 entries
                 ' a file adds 25, and with 3 it adds 33. Subfolders count in entries.Length but
                 ' add nothing. The total restarts at 0 in each recursive call.
@@ -372,6 +373,35 @@ Partial Public NotInheritable Class MainForm
             End If
         Next
 
+    End Sub
+
+#End Region
+
+#Region " Loading "
+
+    ''' <summary>
+    ''' Restores the saved locations, sets up the local folders and the settings file, then looks
+    ''' for a device.
+    ''' </summary>
+    Private Sub LoadSettings(sender As Object, e As EventArgs) Handles Me.Load
+        Me._settingsKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(StringTable.GetString(-151340000))
+        Dim saved As String = CStr(Me._settingsKey.GetValue(StringTable.GetString(-151330736)))
+        If saved <> Nothing Then Me.GetLocationComboBox().Items.AddRange(saved.Split(StringTable.GetString(-151327804).ToCharArray()))
+        Me._client = New System.Net.Sockets.TcpClient()
+
+        Me.VideoDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyVideos))
+        Me.AudioDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyMusic))
+        Me.ImageDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures))
+        Me.ImportDirectory = New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), StringTable.GetString(-151340001)))
+        For Each folder As IO.DirectoryInfo In {Me.VideoDirectory, Me.AudioDirectory, Me.ImageDirectory, Me.ImportDirectory}
+            folder.Create()
+        Next
+
+        If Not IO.File.Exists(StringTable.GetString(-151325227)) Then
+            IO.File.WriteAllBytes(StringTable.GetString(-151325227), LocalizedResources.GetBinaryResource())
+        End If
+        Me.LoadPlaylistXml()
+        Me.ScanDrives()
     End Sub
 
 #End Region
@@ -399,7 +429,7 @@ Partial Public NotInheritable Class MainForm
             Me._client.Close()
         End If
 
-        For Each item As String In Me.GetSortComboBox().Items
+        For Each item As String In Me.GetLocationComboBox().Items
             Me._savedPaths &= item & StringTable.GetString(-151327804)
         Next
 
