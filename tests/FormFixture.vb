@@ -1,0 +1,61 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Starts the main window as the program does, with My Videos, My Music and My Pictures in a
+''' temporary folder and no device attached, and removes what the run made.
+''' </summary>
+Public MustInherit Class FormFixture
+    Implements IDisposable
+
+    Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
+    Protected ReadOnly Packages As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Packages")
+    Private ReadOnly _packagesBefore As String() = If(Directory.Exists(Packages), Directory.GetFiles(Packages), Nothing)
+    Private ReadOnly _keyBefore As Boolean = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Program") IsNot Nothing
+    Protected Form As MainForm
+
+    Protected Sub New()
+        For Each name As String In {"VIDEOS", "MUSIC", "PICTURES"}
+            Environment.SetEnvironmentVariable("XDG_" & name & "_DIR", Path.Combine(Root, name))
+        Next
+        Device("detach")
+        File.Delete("Settings.xml")
+        Form = New MainForm()
+        Form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Protected Shared Sub Device(ByVal action As String)
+        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(folder, "stubs"))
+            folder = Path.GetDirectoryName(folder.TrimEnd("/"c))
+        Loop
+        Process.Start("bash", Path.Combine(folder, "stubs", "device", action)).WaitForExit()
+    End Sub
+
+    ''' <summary>Lets the window run until the condition holds (the transfers are copied).</summary>
+    Protected Shared Sub RunUntil(ByVal condition As Func(Of Boolean))
+        Dim deadline As Date = Date.Now.AddSeconds(10)
+        Do Until condition() OrElse Date.Now > deadline
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        Loop
+        Assert.True(condition())
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Form.Close()
+        Form.Dispose()
+        Device("detach")
+        Directory.Delete(Root, True)
+        File.Delete("Settings.xml")
+        If _packagesBefore Is Nothing Then
+            Directory.Delete(Packages, True)
+        Else
+            For Each made As String In Directory.GetFiles(Packages).Except(_packagesBefore)
+                File.Delete(made)
+            Next
+        End If
+        If Not _keyBefore Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Program")
+    End Sub
+
+End Class

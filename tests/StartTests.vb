@@ -1,0 +1,14 @@
+Public Class StartTests
+    Inherits FormFixture
+
+    <Fact>
+    Public Sub LoadSetsUpTheFoldersAndTheSettingsFile()
+        For Each name As String In {"VIDEOS", "MUSIC", "PICTURES"}
+            Assert.True(Directory.Exists(Path.Combine(Root, name)))
+        Next
+        Assert.True(Directory.Exists(Packages))
+        Assert.Contains("<Settings>", File.ReadAllText("Settings.xml"))
+        Assert.False(Form.GetTenthGroupBox.Enabled)
+    End Sub
+
+End Class
