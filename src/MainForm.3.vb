@@ -154,9 +154,10 @@ Partial Public NotInheritable Class MainForm
         Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
         For Each itm As ListViewItem In selection.SelectedItems
             ' File.Delete does not throw for a missing file, but it does throw for one that is
-            ' locked. The lists are not refreshed here.
+            ' locked. The lists are refreshed afterwards.
             File.Delete(itm.SubItems(1).Text)
         Next
+        RefreshMediaLists()
         ' The playlist may still point at the deleted paths, so it is emptied.
         GetMediaPlayer().currentPlaylist.clear()
     End Sub
@@ -168,6 +169,7 @@ Partial Public NotInheritable Class MainForm
             For Each itm As ListViewItem In CallByName(sender, StringTable.GetString(-151325024), CallType.Get)
                 File.Delete(itm.SubItems(1).Text)
             Next
+            RefreshMediaLists()
             GetMediaPlayer().currentPlaylist.clear()
         End If
     End Sub

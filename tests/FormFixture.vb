@@ -42,6 +42,41 @@ Public MustInherit Class FormFixture
         Assert.True(condition())
     End Sub
 
+    Protected Shared Function MakeFile(ByVal folder As String, ByVal name As String) As String
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, name), name)
+        Return Path.Combine(folder, name)
+    End Function
+
+    ''' <summary>Picks the files in the dialog and confirms it, as a user does.</summary>
+    Protected Shared Sub Choose(ByVal dialog As OpenFileDialog, ByVal ParamArray files() As String)
+        GetType(FileDialog).GetField("fileNames", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(dialog, files)
+        Raise(dialog, "OnFileOk", New ComponentModel.CancelEventArgs())
+    End Sub
+
+    ''' <summary>Raises a control's event through its protected On... method, as input does.</summary>
+    Protected Shared Sub Raise(ByVal target As Object, ByVal method As String, ByVal args As EventArgs)
+        target.GetType().GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(target, {args})
+    End Sub
+
+    ''' <summary>Opens the menu on the list and clicks the item; False when the menu did not open.</summary>
+    Protected Shared Function ClickMenu(ByVal list As ListView, ByVal item As ToolStripMenuItem) As Boolean
+        Dim menu As ContextMenuStrip = CType(item.Owner, ContextMenuStrip)
+        Dim rightClick As Message = Message.Create(list.Handle, &H7B, list.Handle, IntPtr.Zero)
+        list.GetType().GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(list, {rightClick})
+        Dim opened As Boolean = menu.Visible
+        If opened Then item.PerformClick()
+        menu.Close()
+        Return opened
+    End Function
+
+    Protected Shared Sub SelectAll(ByVal list As ListView)
+        Dim onScreen As IntPtr = list.Handle ' a list selects only once its window exists
+        For Each item As ListViewItem In list.Items
+            item.Selected = True
+        Next
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Form.Close()
         Form.Dispose()

@@ -1,0 +1,108 @@
+Public Class MediaTests
+    Inherits FormFixture
+
+    Private ReadOnly Videos As String = Path.Combine(Root, "VIDEOS")
+    Private ReadOnly Music As String = Path.Combine(Root, "MUSIC")
+
+    <Fact>
+    Public Sub ImportRoutesByExtensionAndSkipsOthers()
+        Dim source As String = Path.Combine(Root, "in")
+        Choose(Form.GetImportDialog, MakeFile(source, "a.avi"), MakeFile(source, "b.mp4"), MakeFile(source, "c.mp3"),
+               MakeFile(source, "d.jpg"), MakeFile(source, "e.txt"), MakeFile(source, "F.AVI"))
+        Assert.Equal("Importing media files...", Form.GetStatusLabel.Text)
+        Assert.Equal(ProgressBarStyle.Marquee, Form.GetProgressBar.Style)
+        RunUntil(Function() Form.GetHistoryListView.Items.Count = 2 AndAlso Form.GetStatusLabel.Text = "Ready")
+        Assert.Equal({"F.AVI", "a.avi", "b.mp4"}, Directory.GetFiles(Videos).Select(AddressOf Path.GetFileName).OrderBy(Function(n) n, StringComparer.Ordinal))
+        Assert.Equal("c.mp3", Form.GetLibraryListView.Items(0).Text)
+        Assert.Equal("d.jpg", Form.GetRecentListView.Items(0).Text)
+        Assert.Equal(5, Directory.GetFiles(Root, "*", SearchOption.AllDirectories).Count(Function(f) Not f.Contains("/in/")))
+    End Sub
+
+    <Fact>
+    Public Sub PlayReplacesThePlaylistWithTheSelection()
+        MakeFile(Music, "x.mp3")
+        MakeFile(Music, "y.mp3")
+        Form.GetRefreshButton.PerformClick()
+        Form.GetMediaPlayer.Items.Add("old")
+        SelectAll(Form.GetLibraryListView)
+        Assert.True(ClickMenu(Form.GetLibraryListView, Form.GetCopyMenuItem))
+        Assert.Equal({"x.mp3", "y.mp3"}, Form.GetMediaPlayer.Items.Cast(Of Object).Select(Function(m) m.ToString()).OrderBy(Function(n) n))
+
+        Raise(Form.GetLibraryListView, "OnDoubleClick", EventArgs.Empty)
+        Assert.Equal(2, Form.GetMediaPlayer.Items.Count)
+    End Sub
+
+    <Fact>
+    Public Sub MenuDoesNotOpenOnAnEmptySelection()
+        MakeFile(Music, "x.mp3")
+        Form.GetRefreshButton.PerformClick()
+        Assert.False(ClickMenu(Form.GetLibraryListView, Form.GetExitMenuItem))
+        Assert.True(File.Exists(Path.Combine(Music, "x.mp3")))
+    End Sub
+
+    <Fact>
+    Public Sub CopiesGoToTheOtherSideOnly()
+        Device("attach")
+        MakeFile(Videos, "v.avi")
+        MakeFile("/VIDEO", "w.mp4")
+        Form.GetRefreshButton.PerformClick()
+        SelectAll(Form.GetHistoryListView)
+        SelectAll(Form.GetQueueListView)
+        ClickMenu(Form.GetHistoryListView, Form.GetOpenMenuItem)
+        ClickMenu(Form.GetQueueListView, Form.GetOpenMenuItem)
+        ClickMenu(Form.GetQueueListView, Form.GetSaveMenuItem)
+        RunUntil(Function() Form.GetHistoryListView.Items.Count = 2 AndAlso Form.GetQueueListView.Items.Count = 2)
+        Assert.True(File.Exists("/VIDEO/v.avi"))
+        Assert.True(File.Exists(Path.Combine(Videos, "w.mp4")))
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesFilesAndEmptiesThePlaylist()
+        MakeFile(Music, "x.mp3")
+        MakeFile(Videos, "v.avi")
+        Form.GetRefreshButton.PerformClick()
+        Form.GetMediaPlayer.Items.Add("old")
+        SelectAll(Form.GetLibraryListView)
+        Assert.True(ClickMenu(Form.GetLibraryListView, Form.GetExitMenuItem))
+        Assert.False(File.Exists(Path.Combine(Music, "x.mp3")))
+        Assert.Empty(Form.GetLibraryListView.Items)
+        Assert.Empty(Form.GetMediaPlayer.Items)
+
+        SelectAll(Form.GetHistoryListView)
+        Raise(Form.GetHistoryListView, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+        Assert.False(File.Exists(Path.Combine(Videos, "v.avi")))
+        Assert.Empty(Form.GetHistoryListView.Items)
+    End Sub
+
+    <Fact>
+    Public Sub DropsSwitchTheTabAndCopyOrAreRefused()
+        Device("attach")
+        Dim song As String = MakeFile(Music, "x.mp3")
+        Dim drop As New DragEventArgs(New DataObject("LocalMusic", New List(Of String) From {song}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
+        Form.GetRefreshButton.PerformClick()
+        Raise(Form.GetArchiveListView, "OnDragEnter", drop)
+        Assert.Equal(DragDropEffects.Copy, drop.Effect)
+        Assert.Same(Form.GetFifthTabPage, Form.GetSecondTabControl.SelectedTab)
+        Raise(Form.GetArchiveListView, "OnDragDrop", drop)
+        RunUntil(Function() Form.GetArchiveListView.Items.Count = 1)
+        Assert.True(File.Exists("/MUSIC/x.mp3"))
+
+        ' A computer list refuses its own side's drag and any other data.
+        For Each data As DataObject In {New DataObject("LocalMusic", New List(Of String)), New DataObject(DataFormats.FileDrop, {song})}
+            Dim refused As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
+            Raise(Form.GetLibraryListView, "OnDragEnter", refused)
+            Assert.Equal(DragDropEffects.None, refused.Effect)
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FailedTransferIsReportedAndTheRestCopy()
+        Dim target As String = MakeFile(Videos, "b.avi")
+        Form.GetTransferForm.TransferQueue.Enqueue(New FileTransfer(Path.Combine(Root, "gone.avi"), Path.Combine(Videos, "a.avi"), True))
+        Form.GetTransferForm.TransferQueue.Enqueue(New FileTransfer(MakeFile(Root, "new.avi"), target, True))
+        RunUntil(Function() Form.GetHistoryListView.Items.Count = 1)
+        Assert.Equal("new.avi", File.ReadAllText(target))
+        Assert.True(Form.GetTransferForm.Visible)
+    End Sub
+
+End Class
