@@ -2,16 +2,18 @@
 
 ''' <summary>
 ''' Starts the main window as the program does, with My Videos, My Music and My Pictures in a
-''' temporary folder and no device attached, and removes what the run made.
+''' temporary folder, the tests' home (test.runsettings) and no device attached, and removes what
+''' the run made.
 ''' </summary>
 Public MustInherit Class FormFixture
     Implements IDisposable
 
     Protected ReadOnly Root As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
     Protected ReadOnly Packages As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Packages")
-    Private ReadOnly _packagesBefore As String() = If(Directory.Exists(Packages), Directory.GetFiles(Packages), Nothing)
-    Private ReadOnly _keyBefore As Boolean = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Program") IsNot Nothing
     Protected Form As MainForm
+
+    Private Shared ReadOnly UiWork As New Concurrent.BlockingCollection(Of Action)
+    Private Shared ReadOnly UiThread As Threading.Thread = StartUiThread()
 
     Protected Sub New()
         For Each name As String In {"VIDEOS", "MUSIC", "PICTURES"}
@@ -19,9 +21,44 @@ Public MustInherit Class FormFixture
         Next
         Device("detach")
         File.Delete("Settings.xml")
-        Form = New MainForm()
-        Form.Show()
-        Application.DoEvents()
+        OnUi(Sub()
+                 Form = New MainForm()
+                 Form.Show()
+                 Application.DoEvents()
+             End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Windows belong to the thread that made them, and xunit may move a test between threads, so
+    ''' every window of every test lives on this one thread, with the context Application.Run sets.
+    ''' </summary>
+    Private Shared Function StartUiThread() As Threading.Thread
+        Dim thread As New Threading.Thread(Sub()
+                                               Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                                               For Each work As Action In UiWork.GetConsumingEnumerable()
+                                                   work()
+                                               Next
+                                           End Sub) With {.IsBackground = True}
+        thread.SetApartmentState(Threading.ApartmentState.STA)
+        thread.Start()
+        Return thread
+    End Function
+
+    ''' <summary>Runs the steps on the window's thread and passes on what they throw.</summary>
+    Protected Shared Sub OnUi(ByVal steps As Action)
+        Dim failure As Exception = Nothing
+        Using done As New Threading.ManualResetEventSlim()
+            UiWork.Add(Sub()
+                           Try
+                               steps()
+                           Catch ex As Exception
+                               failure = ex
+                           End Try
+                           done.Set()
+                       End Sub)
+            done.Wait()
+        End Using
+        If failure IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(failure).Throw()
     End Sub
 
     Protected Shared Sub Device(ByVal action As String)
@@ -78,19 +115,15 @@ Public MustInherit Class FormFixture
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Form.Close()
-        Form.Dispose()
+        OnUi(Sub()
+                 Form.Close()
+                 Form.Dispose()
+             End Sub)
         Device("detach")
         Directory.Delete(Root, True)
         File.Delete("Settings.xml")
-        If _packagesBefore Is Nothing Then
-            Directory.Delete(Packages, True)
-        Else
-            For Each made As String In Directory.GetFiles(Packages).Except(_packagesBefore)
-                File.Delete(made)
-            Next
-        End If
-        If Not _keyBefore Then Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Program")
+        Directory.Delete(Packages, True)
+        Microsoft.Win32.Registry.CurrentUser.DeleteSubKeyTree("Software\Program")
     End Sub
 
 End Class

@@ -3,12 +3,14 @@ Public Class StartTests
 
     <Fact>
     Public Sub LoadSetsUpTheFoldersAndTheSettingsFile()
-        For Each name As String In {"VIDEOS", "MUSIC", "PICTURES"}
-            Assert.True(Directory.Exists(Path.Combine(Root, name)))
-        Next
-        Assert.True(Directory.Exists(Packages))
-        Assert.Contains("<Settings>", File.ReadAllText("Settings.xml"))
-        Assert.False(Form.GetTenthGroupBox.Enabled)
+        OnUi(Sub()
+                 For Each name As String In {"VIDEOS", "MUSIC", "PICTURES"}
+                     Assert.True(Directory.Exists(Path.Combine(Root, name)))
+                 Next
+                 Assert.True(Directory.Exists(Packages))
+                 Assert.Contains("<Settings>", File.ReadAllText("Settings.xml"))
+                 Assert.False(Form.GetTenthGroupBox.Enabled)
+             End Sub)
     End Sub
 
 End Class
