@@ -104,10 +104,11 @@ Partial Public NotInheritable Class MainForm
         Dim list As ListView = CType(Me.GetTreeContextMenu().SourceControl, ListView)
 
         For Each item As ListViewItem In list.SelectedItems
-            ' File.Delete does nothing when the file is already gone. The list is not refreshed
-            ' here.
+            ' File.Delete does nothing when the file is already gone. The lists are refreshed
+            ' afterwards.
             IO.File.Delete(item.SubItems(2).Text)
         Next
+        Me.RefreshImageList()
     End Sub
 
     Private Sub DeleteOnDeleteKey(ByVal sender As Object, ByVal e As KeyEventArgs)
@@ -116,6 +117,7 @@ Partial Public NotInheritable Class MainForm
             For Each item As ListViewItem In sender.SelectedItems
                 IO.File.Delete(item.SubItems(2).Text)
             Next
+            Me.RefreshImageList()
         End If
     End Sub
 
