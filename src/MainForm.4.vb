@@ -182,39 +182,37 @@ Partial Public NotInheritable Class MainForm
 #Region " Check Disks "
 
     Private Sub ScanDrives()
-        ' The search runs only while no device root is set, and refreshing the lists happens
-        ' either way.
-        If Not Me.IncludeSubfolders Then
-            For Each drive As String In IO.Directory.GetLogicalDrives
-                ' GetLogicalDrives returns roots with a trailing separator, such as "E:\", so
-                ' plain concatenation yields a path at the drive root.
-                If IO.File.Exists(drive & StringTable.GetString(-151325633)) Then
-                    Me._rootPath = drive
-                    Me.IncludeSubfolders = True
-                    Me.VideoSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325624)))
-                    Me.AudioSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325603)))
-                    Me.ImageSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325598)))
-                    Me._driveFolderFour = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325584)))
-                    Me.ExtraImageDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151323763)))
-                    Me.GetDetailsGroup().Enabled = True
-                    Me.GetTenthGroupBox().Enabled = True
-                    Me.GetOpenMenuItem().Enabled = True
-                    Me.GetSideGroup().Enabled = True
-                    Me.GetDeleteMenuItem().Enabled = True
-                    ' The first drive holding the marker file wins. If no drive matches, the last
-                    ' pass of the else branch leaves the device controls disabled.
-                    Exit For
-                Else
-                    Me._rootPath = String.Empty
-                    Me.IncludeSubfolders = False
-                    Me.GetDetailsGroup().Enabled = False
-                    Me.GetTenthGroupBox().Enabled = False
-                    Me.GetOpenMenuItem().Enabled = False
-                    Me.GetSideGroup().Enabled = False
-                    Me.GetDeleteMenuItem().Enabled = False
-                End If
-            Next
-        End If
+        ' The search runs on every call, so a removed device is let go, and refreshing the
+        ' lists follows.
+        For Each drive As String In IO.Directory.GetLogicalDrives
+            ' GetLogicalDrives returns roots with a trailing separator, such as "E:\", so
+            ' plain concatenation yields a path at the drive root.
+            If IO.File.Exists(drive & StringTable.GetString(-151325633)) Then
+                Me._rootPath = drive
+                Me.IncludeSubfolders = True
+                Me.VideoSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325624)))
+                Me.AudioSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325603)))
+                Me.ImageSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325598)))
+                Me._driveFolderFour = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325584)))
+                Me.ExtraImageDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151323763)))
+                Me.GetDetailsGroup().Enabled = True
+                Me.GetTenthGroupBox().Enabled = True
+                Me.GetOpenMenuItem().Enabled = True
+                Me.GetSideGroup().Enabled = True
+                Me.GetDeleteMenuItem().Enabled = True
+                ' The first drive holding the marker file wins. If no drive matches, the last
+                ' pass of the else branch leaves the device controls disabled.
+                Exit For
+            Else
+                Me._rootPath = String.Empty
+                Me.IncludeSubfolders = False
+                Me.GetDetailsGroup().Enabled = False
+                Me.GetTenthGroupBox().Enabled = False
+                Me.GetOpenMenuItem().Enabled = False
+                Me.GetSideGroup().Enabled = False
+                Me.GetDeleteMenuItem().Enabled = False
+            End If
+        Next
         Me.RefreshFolderLists()
         Me.RefreshMediaLists()
         Me.RefreshImageList()
