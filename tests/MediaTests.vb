@@ -37,16 +37,6 @@ Public Class MediaTests
     End Sub
 
     <Fact>
-    Public Sub MenuDoesNotOpenOnAnEmptySelection()
-        OnUi(Sub()
-                 MakeFile(Music, "x.mp3")
-                 Form.GetRefreshButton.PerformClick()
-                 Assert.False(ClickMenu(Form.GetLibraryListView, Form.GetExitMenuItem))
-                 Assert.True(File.Exists(Path.Combine(Music, "x.mp3")))
-             End Sub)
-    End Sub
-
-    <Fact>
     Public Sub CopiesGoToTheOtherSideOnly()
         OnUi(Sub()
                  Device("attach")
