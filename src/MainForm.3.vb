@@ -152,25 +152,25 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub DeleteSelectedFiles(sender As Object, e As System.EventArgs)
         Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        ' The playlist is emptied first, so the player lets go of a file it is playing.
+        GetMediaPlayer().currentPlaylist.clear()
         For Each itm As ListViewItem In selection.SelectedItems
             ' File.Delete does not throw for a missing file, but it does throw for one that is
             ' locked. The lists are refreshed afterwards.
             File.Delete(itm.SubItems(1).Text)
         Next
         RefreshMediaLists()
-        ' The playlist may still point at the deleted paths, so it is emptied.
-        GetMediaPlayer().currentPlaylist.clear()
     End Sub
 
     Private Sub DeleteOnKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         'Referenced when KeyDown Event (eg: Delete Key)
         If e.KeyCode = Keys.Delete Then
+            GetMediaPlayer().currentPlaylist.clear()
             ' Deletes every item the property yields, with no confirmation step.
             For Each itm As ListViewItem In CallByName(sender, StringTable.GetString(-151325024), CallType.Get)
                 File.Delete(itm.SubItems(1).Text)
             Next
             RefreshMediaLists()
-            GetMediaPlayer().currentPlaylist.clear()
         End If
     End Sub
 

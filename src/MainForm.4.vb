@@ -58,6 +58,8 @@ Partial Public NotInheritable Class MainForm
                 Select Case entry.FileName
                     Case iconName
                         entry.Extract(iconStream)
+                        ' Rewound like the info stream, so the image is read from its start.
+                        iconStream.Seek(0, IO.SeekOrigin.Begin)
                 End Select
             Next
         Finally
@@ -425,7 +427,8 @@ Partial Public NotInheritable Class MainForm
     Private Sub SaveDrivesAndClose(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         If Me.GetSerialPort().IsOpen Then
             Me.GetSerialPort().Close()
-        ElseIf Me._client.Connected Then
+        End If
+        If Me._client.Connected Then
             Me._client.Close()
         End If
 
