@@ -36,7 +36,7 @@ Friend NotInheritable Class DwmFrame
     End Function
 
     Friend Shared Sub ExtendFrame(ByVal handle As IntPtr, ByVal margins As GlassMargins)
-        If IsCompositionEnabled() Then DwmExtendFrameIntoClientArea(handle, margins)
+        DwmExtendFrameIntoClientArea(handle, margins)
     End Sub
 
 End Class
