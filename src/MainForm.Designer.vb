@@ -15,139 +15,139 @@ Partial Public NotInheritable Class MainForm
         Me.Size = New Size(900, 600)
 
         ' Top: the upper strip and the action buttons.
-        GetUpperToolStrip = New ToolStrip With {.Dock = DockStyle.Top}
-        AddHandler GetUpperToolStrip.MouseDown, AddressOf DragWindowOnMouseDown
-        GetOpenButton = New Button With {.Text = StringTable.GetString(-151340012), .AutoSize = True}
-        AddHandler GetOpenButton.Click, Sub() GetImportDialog.ShowDialog()
-        SaveButton = New Button With {.Text = StringTable.GetString(-151340013), .AutoSize = True}
-        AddHandler SaveButton.Click, AddressOf ShowImportDialog
-        GetRefreshButton = New Button With {.Text = StringTable.GetString(-151340014), .AutoSize = True}
-        AddHandler GetRefreshButton.Click, Sub() ScanDrives()
+        UpperToolStrip = New ToolStrip With {.Dock = DockStyle.Top}
+        AddHandler UpperToolStrip.MouseDown, AddressOf DragWindowOnMouseDown
+        ImportMediaButton = New Button With {.Text = StringTable.GetString(-151340012), .AutoSize = True}
+        AddHandler ImportMediaButton.Click, Sub() MediaImportDialog.ShowDialog()
+        ImportPackagesButton = New Button With {.Text = StringTable.GetString(-151340013), .AutoSize = True}
+        AddHandler ImportPackagesButton.Click, AddressOf ShowImportDialog
+        RefreshButton = New Button With {.Text = StringTable.GetString(-151340014), .AutoSize = True}
+        AddHandler RefreshButton.Click, Sub() ScanDrives()
         Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
-        buttons.Controls.AddRange({GetOpenButton, SaveButton, GetRefreshButton})
-        GetActionsGroup = New GroupBox With {.Dock = DockStyle.Top, .Height = 60}
-        GetActionsGroup.Controls.Add(buttons)
+        buttons.Controls.AddRange({ImportMediaButton, ImportPackagesButton, RefreshButton})
+        ActionsGroup = New GroupBox With {.Dock = DockStyle.Top, .Height = 60}
+        ActionsGroup.Controls.Add(buttons)
 
         ' Bottom: status and progress.
-        GetStatusLabel = New ToolStripStatusLabel(StringTable.GetString(-151325140))
-        GetProgressBar = New ToolStripProgressBar()
-        GetLowerToolStrip = New StatusStrip()
-        GetLowerToolStrip.Items.AddRange(New ToolStripItem() {GetStatusLabel, GetProgressBar})
+        StatusLabel = New ToolStripStatusLabel(StringTable.GetString(-151325140))
+        StatusProgressBar = New ToolStripProgressBar()
+        LowerToolStrip = New StatusStrip()
+        LowerToolStrip.Items.AddRange(New ToolStripItem() {StatusLabel, StatusProgressBar})
 
         ' Right: the info panel with one sub-panel per control group.
-        GetTabOneControlA = NewInfoPanel(-151340003)
-        GetTabOneControlB = NewInfoPanel(-151340003)
-        GetTabOneControlC = NewInfoPanel(-151340003)
-        GetTabThreeControl = NewInfoPanel(-151340005)
-        GetTabFiveControl = NewInfoPanel(-151340007)
-        GetInfoPanel = New HostedPanel With {.Dock = DockStyle.Right, .Width = 150, .Visible = False}
-        GetInfoPanel.Controls.AddRange({GetTabFiveControl, GetTabThreeControl, GetTabOneControlC, GetTabOneControlB, GetTabOneControlA})
+        MediaInfoPanelA = NewInfoPanel(-151340003)
+        MediaInfoPanelB = NewInfoPanel(-151340003)
+        MediaInfoPanelC = NewInfoPanel(-151340003)
+        PackagesInfoPanel = NewInfoPanel(-151340005)
+        DevicesInfoPanel = NewInfoPanel(-151340007)
+        InfoPanel = New HostedPanel With {.Dock = DockStyle.Right, .Width = 150, .Visible = False}
+        InfoPanel.Controls.AddRange({DevicesInfoPanel, PackagesInfoPanel, MediaInfoPanelC, MediaInfoPanelB, MediaInfoPanelA})
 
         ' The media lists' menu.
-        GetCopyMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340015), Nothing, AddressOf AddSelectedToPlaylist)
-        GetOpenMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedToSubfolders)
-        GetSaveMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedToMainFolders)
-        GetExitMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedFiles)
-        GetListContextMenu = New ContextMenuStrip(components)
-        GetListContextMenu.Items.AddRange(New ToolStripItem() {GetCopyMenuItem, GetOpenMenuItem, GetSaveMenuItem, GetExitMenuItem})
-        AddHandler GetListContextMenu.Opening, AddressOf ValidateTabVisibility
+        PlayMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340015), Nothing, AddressOf AddSelectedToPlaylist)
+        CopyMediaToDeviceMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedToSubfolders)
+        CopyMediaToLocalMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedToMainFolders)
+        DeleteMediaMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedFiles)
+        MediaContextMenu = New ContextMenuStrip(components)
+        MediaContextMenu.Items.AddRange(New ToolStripItem() {PlayMenuItem, CopyMediaToDeviceMenuItem, CopyMediaToLocalMenuItem, DeleteMediaMenuItem})
+        AddHandler MediaContextMenu.Opening, AddressOf ValidateTabVisibility
 
         ' The package lists' menu.
-        GetDeleteMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedToRemote)
-        GetRenameMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedToLocal)
-        GetPasteMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedFiles2)
-        GetTreeContextMenu = New ContextMenuStrip(components)
-        GetTreeContextMenu.Items.AddRange(New ToolStripItem() {GetDeleteMenuItem, GetRenameMenuItem, GetPasteMenuItem})
-        AddHandler GetTreeContextMenu.Opening, AddressOf ValidateTabVisibility
+        CopyPackagesToDeviceMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedToRemote)
+        CopyPackagesToLocalMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedToLocal)
+        DeletePackagesMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedFiles2)
+        PackageContextMenu = New ContextMenuStrip(components)
+        PackageContextMenu.Items.AddRange(New ToolStripItem() {CopyPackagesToDeviceMenuItem, CopyPackagesToLocalMenuItem, DeletePackagesMenuItem})
+        AddHandler PackageContextMenu.Opening, AddressOf ValidateTabVisibility
 
         ' The six media lists: three of the computer, three of the device.
-        GetHistoryListView = New ListView
-        GetLibraryListView = New ListView
-        GetRecentListView = New ListView
-        GetQueueListView = New ListView
-        GetArchiveListView = New ListView
-        GetTrashListView = New ListView
-        For Each list As ListView In {GetHistoryListView, GetLibraryListView, GetRecentListView, GetQueueListView, GetArchiveListView, GetTrashListView}
+        LocalVideoListView = New ListView
+        LocalMusicListView = New ListView
+        LocalPicturesListView = New ListView
+        DeviceVideoListView = New ListView
+        DeviceMusicListView = New ListView
+        DevicePicturesListView = New ListView
+        For Each list As ListView In {LocalVideoListView, LocalMusicListView, LocalPicturesListView, DeviceVideoListView, DeviceMusicListView, DevicePicturesListView}
             list.View = View.List
             list.Dock = DockStyle.Fill
             list.AllowDrop = True
-            list.ContextMenuStrip = GetListContextMenu
+            list.ContextMenuStrip = MediaContextMenu
             AddHandler list.DoubleClick, AddressOf AddAllItemsToPlaylist
             AddHandler list.KeyDown, AddressOf DeleteOnKeyDown
         Next
-        For Each list As ListView In {GetHistoryListView, GetLibraryListView, GetRecentListView}
+        For Each list As ListView In {LocalVideoListView, LocalMusicListView, LocalPicturesListView}
             AddHandler list.ItemDrag, AddressOf BeginItemDrag
             AddHandler list.DragEnter, AddressOf UpdateDragEffect
             AddHandler list.DragDrop, AddressOf DropIntoMainFolders
         Next
-        For Each list As ListView In {GetQueueListView, GetArchiveListView, GetTrashListView}
+        For Each list As ListView In {DeviceVideoListView, DeviceMusicListView, DevicePicturesListView}
             AddHandler list.ItemDrag, AddressOf BeginSecondListDrag
             AddHandler list.DragEnter, AddressOf UpdateSecondListDragEffect
             AddHandler list.DragDrop, AddressOf DropIntoSubfolders
         Next
-        GetSecondTabPage = NewPage(-151340008, GetHistoryListView)
-        GetFirstTabPage = NewPage(-151340009, GetLibraryListView)
-        GetThirdTabPage = NewPage(-151340010, GetRecentListView)
-        GetFourthTabPage = NewPage(-151340008, GetQueueListView)
-        GetFifthTabPage = NewPage(-151340009, GetArchiveListView)
-        GetThirdTabPage2 = NewPage(-151340010, GetTrashListView)
-        GetFirstTabControl = New TabControl With {.Dock = DockStyle.Fill}
-        GetFirstTabControl.TabPages.AddRange({GetSecondTabPage, GetFirstTabPage, GetThirdTabPage})
-        GetSecondTabControl = New TabControl With {.Dock = DockStyle.Fill}
-        GetSecondTabControl.TabPages.AddRange({GetFourthTabPage, GetFifthTabPage, GetThirdTabPage2})
-        GetTenthGroupBox = New GroupBox With {.Text = StringTable.GetString(-151340011), .Dock = DockStyle.Right, .Width = 400}
-        GetTenthGroupBox.Controls.Add(GetSecondTabControl)
+        LocalVideoTabPage = NewPage(-151340008, LocalVideoListView)
+        LocalMusicTabPage = NewPage(-151340009, LocalMusicListView)
+        LocalPicturesTabPage = NewPage(-151340010, LocalPicturesListView)
+        DeviceVideoTabPage = NewPage(-151340008, DeviceVideoListView)
+        DeviceMusicTabPage = NewPage(-151340009, DeviceMusicListView)
+        DevicePicturesTabPage = NewPage(-151340010, DevicePicturesListView)
+        LocalMediaTabControl = New TabControl With {.Dock = DockStyle.Fill}
+        LocalMediaTabControl.TabPages.AddRange({LocalVideoTabPage, LocalMusicTabPage, LocalPicturesTabPage})
+        DeviceMediaTabControl = New TabControl With {.Dock = DockStyle.Fill}
+        DeviceMediaTabControl.TabPages.AddRange({DeviceVideoTabPage, DeviceMusicTabPage, DevicePicturesTabPage})
+        DeviceMediaGroupBox = New GroupBox With {.Text = StringTable.GetString(-151340011), .Dock = DockStyle.Right, .Width = 400}
+        DeviceMediaGroupBox.Controls.Add(DeviceMediaTabControl)
 
         ' The device's data folders.
-        GetNodeTree = New TreeView With {.Dock = DockStyle.Fill}
-        GetDetailsGroup = New GroupBox With {.Text = StringTable.GetString(-151340011), .Dock = DockStyle.Fill}
-        GetDetailsGroup.Controls.Add(GetNodeTree)
+        FolderTreeView = New TreeView With {.Dock = DockStyle.Fill}
+        DeviceFolderGroup = New GroupBox With {.Text = StringTable.GetString(-151340011), .Dock = DockStyle.Fill}
+        DeviceFolderGroup.Controls.Add(FolderTreeView)
 
         ' The package lists.
-        GetSmallImages = New ImageList(components) With {.ColorDepth = ColorDepth.Depth32Bit}
-        GetMainListView = NewPackageList()
-        AddHandler GetMainListView.ItemDrag, AddressOf BeginDragLocalItems
-        AddHandler GetMainListView.DragEnter, AddressOf AcceptDragIntoLocal
-        AddHandler GetMainListView.DragDrop, AddressOf DropIntoLocal
-        GetSideListView = NewPackageList()
-        AddHandler GetSideListView.ItemDrag, AddressOf BeginDragRemoteItems
-        AddHandler GetSideListView.DragEnter, AddressOf AcceptDragIntoRemote
-        AddHandler GetSideListView.DragDrop, AddressOf DropIntoRemote
-        GetSideGroup = New GroupBox With {.Text = StringTable.GetString(-151340011), .Dock = DockStyle.Right, .Width = 400}
-        GetSideGroup.Controls.Add(GetSideListView)
+        SmallImages = New ImageList(components) With {.ColorDepth = ColorDepth.Depth32Bit}
+        LocalPackageListView = NewPackageList()
+        AddHandler LocalPackageListView.ItemDrag, AddressOf BeginDragLocalItems
+        AddHandler LocalPackageListView.DragEnter, AddressOf AcceptDragIntoLocal
+        AddHandler LocalPackageListView.DragDrop, AddressOf DropIntoLocal
+        DevicePackageListView = NewPackageList()
+        AddHandler DevicePackageListView.ItemDrag, AddressOf BeginDragRemoteItems
+        AddHandler DevicePackageListView.DragEnter, AddressOf AcceptDragIntoRemote
+        AddHandler DevicePackageListView.DragDrop, AddressOf DropIntoRemote
+        DevicePackageGroup = New GroupBox With {.Text = StringTable.GetString(-151340011), .Dock = DockStyle.Right, .Width = 400}
+        DevicePackageGroup.Controls.Add(DevicePackageListView)
 
         ' Locations and devices.
-        GetLocationComboBox = New ComboBox With {.Dock = DockStyle.Top}
-        GetDeviceListView = New ListView With {.View = View.Details, .Dock = DockStyle.Fill}
-        GetDeviceListView.Columns.Add(StringTable.GetString(-151325392), 200)
-        GetDeviceListView.Columns.Add(StringTable.GetString(-151325381), 200)
+        LocationComboBox = New ComboBox With {.Dock = DockStyle.Top}
+        DevicesListView = New ListView With {.View = View.Details, .Dock = DockStyle.Fill}
+        DevicesListView.Columns.Add(StringTable.GetString(-151325392), 200)
+        DevicesListView.Columns.Add(StringTable.GetString(-151325381), 200)
 
         ' The player.
-        GetMediaPlayer = New AxWMPLib.AxWindowsMediaPlayer With {.Dock = DockStyle.Fill}
+        MediaPlayer = New AxWMPLib.AxWindowsMediaPlayer With {.Dock = DockStyle.Fill}
 
         Dim mainTabs As New TabControl With {.Dock = DockStyle.Fill}
-        mainTabs.TabPages.AddRange({NewPage(-151340002, GetMediaPlayer), NewPage(-151340003, GetFirstTabControl, GetTenthGroupBox),
-                                    NewPage(-151340004, GetDetailsGroup), NewPage(-151340005, GetMainListView, GetSideGroup),
-                                    NewPage(-151340006, GetLocationComboBox), NewPage(-151340007, GetDeviceListView)})
+        mainTabs.TabPages.AddRange({NewPage(-151340002, MediaPlayer), NewPage(-151340003, LocalMediaTabControl, DeviceMediaGroupBox),
+                                    NewPage(-151340004, DeviceFolderGroup), NewPage(-151340005, LocalPackageListView, DevicePackageGroup),
+                                    NewPage(-151340006, LocationComboBox), NewPage(-151340007, DevicesListView)})
         AddHandler mainTabs.SelectedIndexChanged, AddressOf UpdateControlVisibility
 
         ' Dialogs, workers, the serial port and the transfers.
-        GetImportDialog = New OpenFileDialog With {.Multiselect = True}
-        AddHandler GetImportDialog.FileOk, AddressOf StartImportWorker
-        GetImportWorker = New System.ComponentModel.BackgroundWorker
-        AddHandler GetImportWorker.DoWork, AddressOf ImportDroppedFiles
-        AddHandler GetImportWorker.RunWorkerCompleted, AddressOf ShowImportComplete
-        GetSecondImportDialog = New OpenFileDialog With {.Multiselect = True}
-        AddHandler GetSecondImportDialog.FileOk, AddressOf StartSecondImportWorker
-        GetSecondImportWorker = New System.ComponentModel.BackgroundWorker
-        AddHandler GetSecondImportWorker.DoWork, AddressOf ImportSelectedFiles
-        AddHandler GetSecondImportWorker.RunWorkerCompleted, AddressOf ShowSecondImportComplete
-        GetSerialPort = New System.IO.Ports.SerialPort(components)
-        GetTransferForm = New TransferForm With {.Owner = Me}
-        AddHandler GetTransferForm.QueueEmptied, Sub() ScanDrives()
+        MediaImportDialog = New OpenFileDialog With {.Multiselect = True}
+        AddHandler MediaImportDialog.FileOk, AddressOf StartImportWorker
+        MediaImportWorker = New System.ComponentModel.BackgroundWorker
+        AddHandler MediaImportWorker.DoWork, AddressOf ImportDroppedFiles
+        AddHandler MediaImportWorker.RunWorkerCompleted, AddressOf ShowImportComplete
+        PackageImportDialog = New OpenFileDialog With {.Multiselect = True}
+        AddHandler PackageImportDialog.FileOk, AddressOf StartSecondImportWorker
+        PackageImportWorker = New System.ComponentModel.BackgroundWorker
+        AddHandler PackageImportWorker.DoWork, AddressOf ImportSelectedFiles
+        AddHandler PackageImportWorker.RunWorkerCompleted, AddressOf ShowSecondImportComplete
+        SerialPort = New System.IO.Ports.SerialPort(components)
+        TransferForm = New TransferForm With {.Owner = Me}
+        AddHandler TransferForm.QueueEmptied, Sub() ScanDrives()
 
         ' Docking runs from the last control added to the first.
-        Me.Controls.AddRange({mainTabs, GetInfoPanel, GetActionsGroup, GetUpperToolStrip, GetLowerToolStrip})
+        Me.Controls.AddRange({mainTabs, InfoPanel, ActionsGroup, UpperToolStrip, LowerToolStrip})
     End Sub
 
     Private Function NewPage(ByVal textId As Integer, ByVal ParamArray controls() As Control) As TabPage
@@ -164,7 +164,7 @@ Partial Public NotInheritable Class MainForm
 
     Private Function NewPackageList() As ListView
         Dim list As New ListView With {.View = View.Details, .Dock = DockStyle.Fill, .FullRowSelect = True, .AllowDrop = True,
-                                       .SmallImageList = GetSmallImages, .ContextMenuStrip = GetTreeContextMenu}
+                                       .SmallImageList = SmallImages, .ContextMenuStrip = PackageContextMenu}
         list.Columns.Add(StringTable.GetString(-151340019), 200)
         list.Columns.Add(StringTable.GetString(-151340020), 300)
         AddHandler list.KeyDown, AddressOf DeleteOnDeleteKey

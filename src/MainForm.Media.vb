@@ -29,7 +29,7 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Private Sub StartImportWorker(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         SetProgress(StringTable.GetString(-151324964), 0, StringTable.GetString(-151324950))
-        GetImportWorker().RunWorkerAsync()
+        MediaImportWorker.RunWorkerAsync()
     End Sub
 
     ''' <summary>
@@ -38,17 +38,17 @@ Partial Public NotInheritable Class MainForm
     ''' extension are skipped without notice.
     ''' </summary>
     Private Sub ImportDroppedFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-        For Each file As String In GetImportDialog().FileNames
+        For Each file As String In MediaImportDialog.FileNames
             Select Case CType(Path.GetExtension(file), String).ToLower
                 Case StringTable.GetString(-151324936), StringTable.GetString(-151325181)
                     ' The destination keeps only the file name, e.g. "D:\in\a.avi" into "E:\Video"
                     ' gives "E:\Video\a.avi". Two sources with the same name map to the same
                     ' destination.
-                    GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
+                    TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
                 Case StringTable.GetString(-151325162)
-                    GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioDirectory.FullName, Path.GetFileName(file)), True))
+                    TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioDirectory.FullName, Path.GetFileName(file)), True))
                 Case StringTable.GetString(-151325159)
-                    GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageDirectory.FullName, Path.GetFileName(file)), True))
+                    TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageDirectory.FullName, Path.GetFileName(file)), True))
             End Select
         Next
     End Sub
@@ -62,12 +62,12 @@ Partial Public NotInheritable Class MainForm
     ''' therefore stay empty rather than stale.
     ''' </summary>
     Private Sub RefreshMediaLists()
-        GetHistoryListView().Items.Clear()
-        GetLibraryListView().Items.Clear()
-        GetRecentListView().Items.Clear()
-        GetQueueListView().Items.Clear()
-        GetArchiveListView().Items.Clear()
-        GetTrashListView().Items.Clear()
+        LocalVideoListView.Items.Clear()
+        LocalMusicListView.Items.Clear()
+        LocalPicturesListView.Items.Clear()
+        DeviceVideoListView.Items.Clear()
+        DeviceMusicListView.Items.Clear()
+        DevicePicturesListView.Items.Clear()
 
         Dim mediaFile As FileInfo
         ' GetFiles searches only the top directory. It throws if the folder is missing, which
@@ -75,29 +75,29 @@ Partial Public NotInheritable Class MainForm
         For Each mediaFile In VideoDirectory.GetFiles(StringTable.GetString(-151325116))
             ' Column 1 holds the full path, which every play, copy, delete and drag handler reads.
             ' Image index 0, 1 or 2 marks the media type.
-            GetHistoryListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+            LocalVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
         Next
         For Each mediaFile In VideoDirectory.GetFiles(StringTable.GetString(-151325112))
-            GetHistoryListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+            LocalVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
         Next
         For Each mediaFile In AudioDirectory.GetFiles(StringTable.GetString(-151325092))
-            GetLibraryListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
+            LocalMusicListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
         Next
         For Each mediaFile In ImageDirectory.GetFiles(StringTable.GetString(-151325088))
-            GetRecentListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
+            LocalPicturesListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
         Next
         If IncludeSubfolders = True Then
             For Each mediaFile In VideoSubDirectory.GetFiles(StringTable.GetString(-151325116))
-                GetQueueListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+                DeviceVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
             Next
             For Each mediaFile In VideoSubDirectory.GetFiles(StringTable.GetString(-151325112))
-                GetQueueListView().Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+                DeviceVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
             Next
             For Each mediaFile In AudioSubDirectory.GetFiles(StringTable.GetString(-151325092))
-                GetArchiveListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
+                DeviceMusicListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
             Next
             For Each mediaFile In ImageSubDirectory.GetFiles(StringTable.GetString(-151325088))
-                GetTrashListView().Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
+                DevicePicturesListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
             Next
         End If
     End Sub
@@ -106,54 +106,54 @@ Partial Public NotInheritable Class MainForm
     ' ================ CONTEXT MENUS ================ 
 
     Private Sub AddSelectedToPlaylist(ByVal sender As System.Object, ByVal e As System.EventArgs)
-        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
         ' The playlist is cleared first, so the selection replaces it rather than adding to it.
-        GetMediaPlayer().currentPlaylist.clear()
+        MediaPlayer.currentPlaylist.clear()
         For Each itm As ListViewItem In selection.SelectedItems
-            GetMediaPlayer().currentPlaylist.appendItem(GetMediaPlayer().newMedia(itm.SubItems(1).Text))
+            MediaPlayer.currentPlaylist.appendItem(MediaPlayer.newMedia(itm.SubItems(1).Text))
         Next
     End Sub
 
     Private Sub AddAllItemsToPlaylist(sender As Object, e As System.EventArgs)
-        GetMediaPlayer().currentPlaylist.clear()
+        MediaPlayer.currentPlaylist.clear()
         ' sender must expose the property named by this entry, and it must yield ListViewItem
         ' objects; otherwise the late-bound call fails at run time.
         For Each itm As ListViewItem In CallByName(sender, StringTable.GetString(-151325024), CallType.Get)
-            GetMediaPlayer().currentPlaylist.appendItem(GetMediaPlayer().newMedia(itm.SubItems(1).Text))
+            MediaPlayer.currentPlaylist.appendItem(MediaPlayer.newMedia(itm.SubItems(1).Text))
         Next
     End Sub
 
     Private Sub CopySelectedToSubfolders(sender As Object, e As System.EventArgs)
-        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
         ' Selections from any list other than the three main lists enqueue nothing.
         For Each itm As ListViewItem In selection.SelectedItems
-            If selection Is GetHistoryListView() Then
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
-            ElseIf selection Is GetLibraryListView() Then
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
-            ElseIf selection Is GetRecentListView() Then
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            If selection Is LocalVideoListView Then
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is LocalMusicListView Then
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is LocalPicturesListView Then
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
             End If
         Next
     End Sub
 
     Private Sub CopySelectedToMainFolders(sender As Object, e As System.EventArgs)
-        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
         For Each itm As ListViewItem In selection.SelectedItems
-            If selection Is GetQueueListView() Then
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
-            ElseIf selection Is GetArchiveListView() Then
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
-            ElseIf selection Is GetTrashListView() Then
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            If selection Is DeviceVideoListView Then
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is DeviceMusicListView Then
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+            ElseIf selection Is DevicePicturesListView Then
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
             End If
         Next
     End Sub
 
     Private Sub DeleteSelectedFiles(sender As Object, e As System.EventArgs)
-        Dim selection As ListView = CType(GetListContextMenu().SourceControl, ListView)
+        Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
         ' The playlist is emptied first, so the player lets go of a file it is playing.
-        GetMediaPlayer().currentPlaylist.clear()
+        MediaPlayer.currentPlaylist.clear()
         For Each itm As ListViewItem In selection.SelectedItems
             ' File.Delete does not throw for a missing file, but it does throw for one that is
             ' locked. The lists are refreshed afterwards.
@@ -165,7 +165,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub DeleteOnKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         'Referenced when KeyDown Event (eg: Delete Key)
         If e.KeyCode = Keys.Delete Then
-            GetMediaPlayer().currentPlaylist.clear()
+            MediaPlayer.currentPlaylist.clear()
             ' Deletes every item the property yields, with no confirmation step.
             For Each itm As ListViewItem In CallByName(sender, StringTable.GetString(-151325024), CallType.Get)
                 File.Delete(itm.SubItems(1).Text)
@@ -184,11 +184,11 @@ Partial Public NotInheritable Class MainForm
         For Each itm As ListViewItem In list.SelectedItems
             paths.Add(itm.SubItems(1).Text)
         Next
-        If list Is GetHistoryListView() Then
+        If list Is LocalVideoListView Then
             list.DoDragDrop(New DataObject(StringTable.GetString(-151325068), paths), DragDropEffects.Copy)
-        ElseIf list Is GetLibraryListView() Then
+        ElseIf list Is LocalMusicListView Then
             list.DoDragDrop(New DataObject(StringTable.GetString(-151325062), paths), DragDropEffects.Copy)
-        ElseIf list Is GetRecentListView() Then
+        ElseIf list Is LocalPicturesListView Then
             list.DoDragDrop(New DataObject(StringTable.GetString(-151325303), paths), DragDropEffects.Copy)
         End If
     End Sub
@@ -200,13 +200,13 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Private Sub UpdateDragEffect(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325288)) Then
-            GetFirstTabControl().SelectedTab = GetSecondTabPage()
+            LocalMediaTabControl.SelectedTab = LocalVideoTabPage
             e.Effect = DragDropEffects.Copy
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325271)) Then
-            GetFirstTabControl().SelectedTab = GetFirstTabPage()
+            LocalMediaTabControl.SelectedTab = LocalMusicTabPage
             e.Effect = DragDropEffects.Copy
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325253)) Then
-            GetFirstTabControl().SelectedTab = GetThirdTabPage()
+            LocalMediaTabControl.SelectedTab = LocalPicturesTabPage
             e.Effect = DragDropEffects.Copy
         Else
             e.Effect = DragDropEffects.None
@@ -218,15 +218,15 @@ Partial Public NotInheritable Class MainForm
             ' GetData is late-bound here and yields the List(Of String) built in BeginItemDrag or
             ' BeginSecondListDrag.
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325288))
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
             Next
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325271)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325271))
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioDirectory.FullName, Path.GetFileName(file)), True))
             Next
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325253)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325253))
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageDirectory.FullName, Path.GetFileName(file)), True))
             Next
         End If
     End Sub
@@ -240,24 +240,24 @@ Partial Public NotInheritable Class MainForm
         For Each itm As ListViewItem In list.SelectedItems
             paths.Add(itm.SubItems(1).Text)
         Next
-        If list Is GetQueueListView() Then
+        If list Is DeviceVideoListView Then
             list.DoDragDrop(New DataObject(StringTable.GetString(-151325288), paths), DragDropEffects.Copy)
-        ElseIf list Is GetArchiveListView() Then
+        ElseIf list Is DeviceMusicListView Then
             list.DoDragDrop(New DataObject(StringTable.GetString(-151325271), paths), DragDropEffects.Copy)
-        ElseIf list Is GetTrashListView() Then
+        ElseIf list Is DevicePicturesListView Then
             list.DoDragDrop(New DataObject(StringTable.GetString(-151325253), paths), DragDropEffects.Copy)
         End If
     End Sub
 
     Private Sub UpdateSecondListDragEffect(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
-            GetSecondTabControl().SelectedTab = GetFourthTabPage()
+            DeviceMediaTabControl.SelectedTab = DeviceVideoTabPage
             e.Effect = DragDropEffects.Copy
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325062)) Then
-            GetSecondTabControl().SelectedTab = GetFifthTabPage()
+            DeviceMediaTabControl.SelectedTab = DeviceMusicTabPage
             e.Effect = DragDropEffects.Copy
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325303)) Then
-            GetSecondTabControl().SelectedTab = GetThirdTabPage2()
+            DeviceMediaTabControl.SelectedTab = DevicePicturesTabPage
             e.Effect = DragDropEffects.Copy
         Else
             e.Effect = DragDropEffects.None
@@ -267,15 +267,15 @@ Partial Public NotInheritable Class MainForm
     Private Sub DropIntoSubfolders(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325068))
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(file)), True))
             Next
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325062)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325062))
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(file)), True))
             Next
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325303)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325303))
-                GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(file)), True))
             Next
         End If
     End Sub
@@ -294,15 +294,15 @@ Partial Public NotInheritable Class MainForm
         For Each intPathVariable In intPathLinkRead
             ' Location paths are de-duplicated, but device rows are not, so calling this again
             ' appends the same devices twice.
-            If Not (GetLocationComboBox().Items.Contains(intPathVariable.InnerText)) Then
-                GetLocationComboBox().Items.Add(intPathVariable.InnerText)
+            If Not (LocationComboBox.Items.Contains(intPathVariable.InnerText)) Then
+                LocationComboBox.Items.Add(intPathVariable.InnerText)
             End If
         Next
 
         For Each intPathDevVariable In intPathLinkDevRead
             ' Each device node must have both child nodes. SelectSingleNode returns Nothing when
             ' one is missing, and .InnerText then throws.
-            GetDeviceListView().Items.Add(New ListViewItem(New String() {intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325392)).InnerText, intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325381)).InnerText}))
+            DevicesListView.Items.Add(New ListViewItem(New String() {intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325392)).InnerText, intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325381)).InnerText}))
         Next
 
     End Sub
@@ -313,12 +313,12 @@ Partial Public NotInheritable Class MainForm
         ' Otherwise Opening is cancelled, so it never shows for an empty selection.
         If Not (CallByName(CallByName(CallByName(sender, StringTable.GetString(-151324996), CallType.Get), StringTable.GetString(-151325024), CallType.Get), StringTable.GetString(-151324984), CallType.Get) = 0) Then
             ' Sources other than these two lists keep whatever item visibility was set last time.
-            If CallByName(sender, StringTable.GetString(-151324996), CallType.Get) Is GetMainListView() Then
-                GetDeleteMenuItem().Visible = True
-                GetRenameMenuItem().Visible = False
-            ElseIf CallByName(sender, StringTable.GetString(-151324996), CallType.Get) Is GetSideListView() Then
-                GetDeleteMenuItem().Visible = False
-                GetRenameMenuItem().Visible = True
+            If CallByName(sender, StringTable.GetString(-151324996), CallType.Get) Is LocalPackageListView Then
+                CopyPackagesToDeviceMenuItem.Visible = True
+                CopyPackagesToLocalMenuItem.Visible = False
+            ElseIf CallByName(sender, StringTable.GetString(-151324996), CallType.Get) Is DevicePackageListView Then
+                CopyPackagesToDeviceMenuItem.Visible = False
+                CopyPackagesToLocalMenuItem.Visible = True
             End If
         Else
             e.Cancel = True
@@ -326,18 +326,18 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub ShowImportDialog(ByVal sender As Object, ByVal e As System.EventArgs)
-        GetSecondImportDialog().ShowDialog()
+        PackageImportDialog.ShowDialog()
     End Sub
 
     Private Sub StartSecondImportWorker(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         SetProgress(StringTable.GetString(-151325365), 0, StringTable.GetString(-151324950))
-        GetSecondImportWorker().RunWorkerAsync()
+        PackageImportWorker.RunWorkerAsync()
     End Sub
 
     Private Sub ImportSelectedFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-        For Each file As String In GetSecondImportDialog().FileNames
+        For Each file As String In PackageImportDialog.FileNames
             ' Every chosen file goes to ImportDirectory whatever its extension.
-            GetTransferForm().TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImportDirectory.FullName, Path.GetFileName(file)), True))
+            TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImportDirectory.FullName, Path.GetFileName(file)), True))
         Next
     End Sub
 
@@ -348,18 +348,18 @@ Partial Public NotInheritable Class MainForm
     Private Sub RefreshImageList()
         ' Images are cleared along with both views, so every entry is reloaded through
         ' LoadZipEntry on each refresh.
-        GetSmallImages().Images.Clear()
-        GetMainListView().Items.Clear()
-        GetSideListView().Items.Clear()
+        SmallImages.Images.Clear()
+        LocalPackageListView.Items.Clear()
+        DevicePackageListView.Items.Clear()
 
         For Each imageFile As FileInfo In ImportDirectory.GetFiles(StringTable.GetString(-151325336))
             ' The method on Items is called late-bound with whatever LoadZipEntry returns, so its
             ' type must suit that method.
-            CallByName(GetMainListView().Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
+            CallByName(LocalPackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
         Next
         If IncludeSubfolders Then
             For Each imageFile As FileInfo In ExtraImageDirectory.GetFiles(StringTable.GetString(-151325336))
-                CallByName(GetSideListView().Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
+                CallByName(DevicePackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
             Next
         End If
     End Sub

@@ -70,13 +70,13 @@ Partial Public NotInheritable Class MainForm
         ' The Long length converts to Boolean, so any non-zero size counts as true. With no icon
         ' entry or an empty one, the zip file's associated shell icon is used.
         If iconStream.Length Then
-            Me.GetSmallImages().Images.Add(Image.FromStream(iconStream))
+            Me.SmallImages.Images.Add(Image.FromStream(iconStream))
         Else
-            Me.GetSmallImages().Images.Add(Icon.ExtractAssociatedIcon(filePath))
+            Me.SmallImages.Images.Add(Icon.ExtractAssociatedIcon(filePath))
         End If
         ' The image index is Count - 1, so the icon must be added just before the item is created.
         ' Sub-item 2 holds the package path that the copy, delete and drag handlers read.
-        Return New ListViewItem(New String() {title, description, filePath}, Me.GetSmallImages().Images.Count - 1)
+        Return New ListViewItem(New String() {title, description, filePath}, Me.SmallImages.Images.Count - 1)
     End Function
 
 #End Region
@@ -84,15 +84,15 @@ Partial Public NotInheritable Class MainForm
 #Region " Copy Files "
 
     Private Sub CopySelectedToLocal(ByVal sender As Object, ByVal e As EventArgs)
-        For Each item As ListViewItem In Me.GetSideListView().SelectedItems
+        For Each item As ListViewItem In Me.DevicePackageListView.SelectedItems
             ' The copy keeps the source file name inside the import folder.
-            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
         Next
     End Sub
 
     Private Sub CopySelectedToRemote(ByVal sender As Object, ByVal e As EventArgs)
-        For Each item As ListViewItem In Me.GetMainListView().SelectedItems
-            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
+        For Each item As ListViewItem In Me.LocalPackageListView.SelectedItems
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
         Next
     End Sub
 
@@ -103,7 +103,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub DeleteSelectedFiles2(ByVal sender As Object, ByVal e As EventArgs)
         ' SourceControl is the list the context menu was opened on, so one handler serves both
         ' lists.
-        Dim list As ListView = CType(Me.GetTreeContextMenu().SourceControl, ListView)
+        Dim list As ListView = CType(Me.PackageContextMenu.SourceControl, ListView)
 
         For Each item As ListViewItem In list.SelectedItems
             ' File.Delete does nothing when the file is already gone. The lists are refreshed
@@ -149,7 +149,7 @@ Partial Public NotInheritable Class MainForm
         ' The payload is the List(Of String) placed by the drag source, enumerated as plain paths.
         For Each t In CType(e.Data.GetData(StringTable.GetString(-151325652)), IEnumerable)
             Dim path As String = CStr(t)
-            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(path)), True))
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
 
@@ -173,7 +173,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub DropIntoRemote(ByVal sender As Object, ByVal e As DragEventArgs)
         For Each t In CType(e.Data.GetData(StringTable.GetString(-151325668)), IEnumerable)
             Dim path As String = CStr(t)
-            Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(path)), True))
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
 
@@ -197,22 +197,22 @@ Partial Public NotInheritable Class MainForm
                 Me.ImageSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325598)))
                 Me._driveFolderFour = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325584)))
                 Me.ExtraImageDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151323763)))
-                Me.GetDetailsGroup().Enabled = True
-                Me.GetTenthGroupBox().Enabled = True
-                Me.GetOpenMenuItem().Enabled = True
-                Me.GetSideGroup().Enabled = True
-                Me.GetDeleteMenuItem().Enabled = True
+                Me.DeviceFolderGroup.Enabled = True
+                Me.DeviceMediaGroupBox.Enabled = True
+                Me.CopyMediaToDeviceMenuItem.Enabled = True
+                Me.DevicePackageGroup.Enabled = True
+                Me.CopyPackagesToDeviceMenuItem.Enabled = True
                 ' The first drive holding the marker file wins. If no drive matches, the last
                 ' pass of the else branch leaves the device controls disabled.
                 Exit For
             Else
                 Me._rootPath = String.Empty
                 Me.IncludeSubfolders = False
-                Me.GetDetailsGroup().Enabled = False
-                Me.GetTenthGroupBox().Enabled = False
-                Me.GetOpenMenuItem().Enabled = False
-                Me.GetSideGroup().Enabled = False
-                Me.GetDeleteMenuItem().Enabled = False
+                Me.DeviceFolderGroup.Enabled = False
+                Me.DeviceMediaGroupBox.Enabled = False
+                Me.CopyMediaToDeviceMenuItem.Enabled = False
+                Me.DevicePackageGroup.Enabled = False
+                Me.CopyPackagesToDeviceMenuItem.Enabled = False
             End If
         Next
         Me.RefreshFolderLists()
@@ -221,10 +221,10 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub RefreshFolderLists()
-        Me.GetNodeTree().Nodes.Clear()
+        Me.FolderTreeView.Nodes.Clear()
         If Me.IncludeSubfolders Then
             For Each folder As IO.DirectoryInfo In Me._driveFolderFour.GetDirectories()
-                Me.GetNodeTree().Nodes.Add(folder.Name)
+                Me.FolderTreeView.Nodes.Add(folder.Name)
             Next
         End If
     End Sub
@@ -234,17 +234,17 @@ Partial Public NotInheritable Class MainForm
 #Region " Progress Report "
 
     Private Sub SetProgress(ByVal text As String, ByVal value As Integer, ByVal mode As String)
-        Me.GetStatusLabel().Text = text
+        Me.StatusLabel.Text = text
         ' ProgressBar.Value throws ArgumentOutOfRangeException outside Minimum..Maximum.
-        Me.GetProgressBar().Value = value
+        Me.StatusProgressBar.Value = value
 
         Select Case mode
             Case StringTable.GetString(-151323759)
-                Me.GetProgressBar().Style = ProgressBarStyle.Blocks
+                Me.StatusProgressBar.Style = ProgressBarStyle.Blocks
             Case StringTable.GetString(-151324950)
-                Me.GetProgressBar().Style = ProgressBarStyle.Marquee
+                Me.StatusProgressBar.Style = ProgressBarStyle.Marquee
             Case StringTable.GetString(-151325135)
-                Me.GetProgressBar().Style = ProgressBarStyle.Blocks
+                Me.StatusProgressBar.Style = ProgressBarStyle.Blocks
         End Select
     End Sub
 
@@ -257,33 +257,33 @@ Partial Public NotInheritable Class MainForm
         ' hides it.
         Select Case sender.SelectedIndex
             Case 1
-                Me.GetInfoPanel().Visible = True
-                Me.GetTabOneControlA().Visible = True
-                Me.GetTabOneControlB().Visible = True
-                Me.GetTabOneControlC().Visible = True
-                Me.GetTabThreeControl().Visible = False
-                Me.GetTabFiveControl().Visible = False
+                Me.InfoPanel.Visible = True
+                Me.MediaInfoPanelA.Visible = True
+                Me.MediaInfoPanelB.Visible = True
+                Me.MediaInfoPanelC.Visible = True
+                Me.PackagesInfoPanel.Visible = False
+                Me.DevicesInfoPanel.Visible = False
             Case 3
-                Me.GetInfoPanel().Visible = True
-                Me.GetTabOneControlA().Visible = False
-                Me.GetTabOneControlB().Visible = False
-                Me.GetTabOneControlC().Visible = False
-                Me.GetTabThreeControl().Visible = True
-                Me.GetTabFiveControl().Visible = False
+                Me.InfoPanel.Visible = True
+                Me.MediaInfoPanelA.Visible = False
+                Me.MediaInfoPanelB.Visible = False
+                Me.MediaInfoPanelC.Visible = False
+                Me.PackagesInfoPanel.Visible = True
+                Me.DevicesInfoPanel.Visible = False
             Case 5
-                Me.GetInfoPanel().Visible = True
-                Me.GetTabOneControlA().Visible = False
-                Me.GetTabOneControlB().Visible = False
-                Me.GetTabOneControlC().Visible = False
-                Me.GetTabThreeControl().Visible = False
-                Me.GetTabFiveControl().Visible = True
+                Me.InfoPanel.Visible = True
+                Me.MediaInfoPanelA.Visible = False
+                Me.MediaInfoPanelB.Visible = False
+                Me.MediaInfoPanelC.Visible = False
+                Me.PackagesInfoPanel.Visible = False
+                Me.DevicesInfoPanel.Visible = True
             Case Else
-                Me.GetInfoPanel().Visible = False
-                Me.GetTabOneControlA().Visible = False
-                Me.GetTabOneControlB().Visible = False
-                Me.GetTabOneControlC().Visible = False
-                Me.GetTabFiveControl().Visible = False
-                Me.GetTabThreeControl().Visible = False
+                Me.InfoPanel.Visible = False
+                Me.MediaInfoPanelA.Visible = False
+                Me.MediaInfoPanelB.Visible = False
+                Me.MediaInfoPanelC.Visible = False
+                Me.DevicesInfoPanel.Visible = False
+                Me.PackagesInfoPanel.Visible = False
         End Select
     End Sub
 
@@ -294,8 +294,8 @@ Partial Public NotInheritable Class MainForm
     Private Sub SendLine(ByVal text As String)
         ' The serial port takes precedence. When neither link is open, the text is dropped
         ' silently.
-        If Me.GetSerialPort().IsOpen Then
-            Me.GetSerialPort().WriteLine(text)
+        If Me.SerialPort.IsOpen Then
+            Me.SerialPort.WriteLine(text)
         ElseIf Me._client.Connected Then
             ' ASCII encoding turns any non-ASCII character into "?". The network link gets
             ' Environment.NewLine, while SerialPort.WriteLine uses the port's own NewLine setting.
@@ -366,7 +366,7 @@ Partial Public NotInheritable Class MainForm
                 ' entry to that call.
                 Call Me.CopyDirectoryRecursive(entry, target & IO.Path.GetFileName(entry))
             Else
-                Call Me.GetTransferForm().TransferQueue.Enqueue(New FileTransfer(entry, target & IO.Path.GetFileName(entry), True))
+                Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(entry, target & IO.Path.GetFileName(entry), True))
                 ' Each queued file adds 100 \ entries.Length with integer division. With 4 entries
                 ' a file adds 25, and with 3 it adds 33. Subfolders count in entries.Length but
                 ' add nothing. The total restarts at 0 in each recursive call.
@@ -388,7 +388,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub LoadSettings(sender As Object, e As EventArgs) Handles Me.Load
         Me._settingsKey = Microsoft.Win32.Registry.CurrentUser.CreateSubKey(StringTable.GetString(-151340000))
         Dim saved As String = CStr(Me._settingsKey.GetValue(StringTable.GetString(-151330736)))
-        If saved <> Nothing Then Me.GetLocationComboBox().Items.AddRange(saved.Split(StringTable.GetString(-151327804).ToCharArray()))
+        If saved <> Nothing Then Me.LocationComboBox.Items.AddRange(saved.Split(StringTable.GetString(-151327804).ToCharArray()))
         Me._client = New System.Net.Sockets.TcpClient()
 
         Me.VideoDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyVideos))
@@ -414,7 +414,7 @@ Partial Public NotInheritable Class MainForm
     ''' Asks for confirmation when a connection is still open.
     ''' </summary>
     Private Sub ConfirmCloseIfConnected(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
-        If Me.GetSerialPort().IsOpen Or Me._client.Connected Then
+        If Me.SerialPort.IsOpen Or Me._client.Connected Then
             Dim result As DialogResult = MessageBox.Show(StringTable.GetString(-151323880), StringTable.GetString(-151338087), MessageBoxButtons.YesNo)
             ' Answering No keeps the form open. The connections are closed only in FormClosed.
             If result = DialogResult.No Then e.Cancel = True
@@ -425,14 +425,14 @@ Partial Public NotInheritable Class MainForm
     ''' Closes the connections and saves the list of paths.
     ''' </summary>
     Private Sub SaveDrivesAndClose(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
-        If Me.GetSerialPort().IsOpen Then
-            Me.GetSerialPort().Close()
+        If Me.SerialPort.IsOpen Then
+            Me.SerialPort.Close()
         End If
         If Me._client.Connected Then
             Me._client.Close()
         End If
 
-        For Each item As String In Me.GetLocationComboBox().Items
+        For Each item As String In Me.LocationComboBox.Items
             Me._savedPaths &= item & StringTable.GetString(-151327804)
         Next
 
@@ -459,12 +459,12 @@ Partial Public NotInheritable Class MainForm
             Case &H31E
                 ' Desktop composition changed.
                 If CBool(DwmFrame.IsCompositionEnabled()) Then
-                    DwmFrame.ExtendFrame(Me.Handle, New DwmFrame.GlassMargins(0, Me.GetUpperToolStrip().Height, 0, Me.GetLowerToolStrip().Height))
-                    Me.GetUpperToolStrip().Renderer = New CustomToolStripRenderer
-                    Me.GetLowerToolStrip().Renderer = New CustomToolStripRenderer
+                    DwmFrame.ExtendFrame(Me.Handle, New DwmFrame.GlassMargins(0, Me.UpperToolStrip.Height, 0, Me.LowerToolStrip.Height))
+                    Me.UpperToolStrip.Renderer = New CustomToolStripRenderer
+                    Me.LowerToolStrip.Renderer = New CustomToolStripRenderer
                 Else
-                    Me.GetUpperToolStrip().RenderMode = ToolStripRenderMode.System
-                    Me.GetLowerToolStrip().RenderMode = ToolStripRenderMode.System
+                    Me.UpperToolStrip.RenderMode = ToolStripRenderMode.System
+                    Me.LowerToolStrip.RenderMode = ToolStripRenderMode.System
                 End If
             Case &H219
                 ' A device was added or removed.
@@ -482,7 +482,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub DragWindowOnMouseDown(sender As Object, e As MouseEventArgs)
-        If Me.GetUpperToolStrip().RenderMode = ToolStripRenderMode.Custom And e.Button = MouseButtons.Left Then
+        If Me.UpperToolStrip.RenderMode = ToolStripRenderMode.Custom And e.Button = MouseButtons.Left Then
             ' Sending WM_NCLBUTTONDOWN with HTCAPTION (2) makes the window move as if its caption
             ' were dragged. This only happens while the custom glass renderer is active.
             Me.DefWndProc(Message.Create(Me.Handle, &HA1S, New IntPtr(&H2S), IntPtr.Zero))

@@ -72,14 +72,14 @@ Partial Public NotInheritable Class MainForm
     ''' This is an ActiveX wrapper, so it must be created and called on the form's STA UI thread,
     ''' never from DoWork.
     ''' </summary>
-    Friend WithEvents GetMediaPlayer As AxWMPLib.AxWindowsMediaPlayer
+    Friend WithEvents MediaPlayer As AxWMPLib.AxWindowsMediaPlayer
     Friend WithEvents EighthGroupBox As GroupBox
-    Friend WithEvents GetFirstTabControl As TabControl
-    Friend WithEvents GetFirstTabPage As TabPage
-    Friend WithEvents GetSecondTabPage As TabPage
-    Friend WithEvents GetThirdTabPage As TabPage
+    Friend WithEvents LocalMediaTabControl As TabControl
+    Friend WithEvents LocalMusicTabPage As TabPage
+    Friend WithEvents LocalVideoTabPage As TabPage
+    Friend WithEvents LocalPicturesTabPage As TabPage
     Friend WithEvents NinthGroupBox As GroupBox
-    Friend WithEvents GetTenthGroupBox As GroupBox
-    Friend WithEvents GetSecondTabControl As TabControl
-    Friend WithEvents GetFourthTabPage As TabPage
+    Friend WithEvents DeviceMediaGroupBox As GroupBox
+    Friend WithEvents DeviceMediaTabControl As TabControl
+    Friend WithEvents DeviceVideoTabPage As TabPage
 End Class

@@ -7,7 +7,7 @@ Public Class DeviceTests
     End Sub
 
     Private Function DeviceControlsEnabled() As Boolean()
-        Return {Form.GetDetailsGroup.Enabled, Form.GetTenthGroupBox.Enabled, Form.GetOpenMenuItem.Enabled, Form.GetSideGroup.Enabled, Form.GetDeleteMenuItem.Enabled}
+        Return {Form.DeviceFolderGroup.Enabled, Form.DeviceMediaGroupBox.Enabled, Form.CopyMediaToDeviceMenuItem.Enabled, Form.DevicePackageGroup.Enabled, Form.CopyPackagesToDeviceMenuItem.Enabled}
     End Function
 
     <Fact>
@@ -18,14 +18,14 @@ Public Class DeviceTests
                  MakeFile("/VIDEO", "v.avi")
                  Send(&H219, &H8000)
                  Assert.All(DeviceControlsEnabled(), Sub(enabled) Assert.True(enabled))
-                 Assert.Single(Form.GetQueueListView.Items)
-                 Assert.Equal("Maps", Form.GetNodeTree.Nodes(0).Text)
+                 Assert.Single(Form.DeviceVideoListView.Items)
+                 Assert.Equal("Maps", Form.FolderTreeView.Nodes(0).Text)
 
                  Device("detach")
-                 Form.GetRefreshButton.PerformClick()
+                 Form.RefreshButton.PerformClick()
                  Assert.All(DeviceControlsEnabled(), Sub(enabled) Assert.False(enabled))
-                 Assert.Empty(Form.GetQueueListView.Items)
-                 Assert.Empty(Form.GetNodeTree.Nodes)
+                 Assert.Empty(Form.DeviceVideoListView.Items)
+                 Assert.Empty(Form.FolderTreeView.Nodes)
              End Sub)
     End Sub
 
@@ -36,8 +36,8 @@ Public Class DeviceTests
                                    "<Devices><Device><Name>One</Name><Address>COM3</Address></Device></Devices></Settings>")
                  Using second As New MainForm()
                      second.Show()
-                     Assert.Equal({"/a", "/b"}, second.GetLocationComboBox.Items.Cast(Of String))
-                     Assert.Equal("COM3", second.GetDeviceListView.Items(0).SubItems(1).Text)
+                     Assert.Equal({"/a", "/b"}, second.LocationComboBox.Items.Cast(Of String))
+                     Assert.Equal("COM3", second.DevicesListView.Items(0).SubItems(1).Text)
                  End Using
              End Sub)
     End Sub
@@ -45,13 +45,13 @@ Public Class DeviceTests
     <Fact>
     Public Sub LocationsAreSavedOnCloseUnlessEmpty()
         OnUi(Sub()
-                 Form.GetLocationComboBox.Items.AddRange({"/x", "/y"})
+                 Form.LocationComboBox.Items.AddRange({"/x", "/y"})
                  Form.Close()
                  Assert.True(Form.IsDisposed)
                  Using second As New MainForm()
                      second.Show()
-                     Assert.Equal({"/x", "/y"}, second.GetLocationComboBox.Items.Cast(Of String))
-                     second.GetLocationComboBox.Items.Clear()
+                     Assert.Equal({"/x", "/y"}, second.LocationComboBox.Items.Cast(Of String))
+                     second.LocationComboBox.Items.Clear()
                      second.Close()
                  End Using
                  Assert.Equal("/x|/y", Microsoft.Win32.Registry.CurrentUser.OpenSubKey("Software\Program").GetValue("Locations"))
@@ -76,14 +76,14 @@ Public Class DeviceTests
     <Fact>
     Public Sub InfoPanelShowsTheTabsOwnControls()
         OnUi(Sub()
-                 Dim tabs As TabControl = CType(Form.GetFirstTabControl.Parent.Parent, TabControl)
-                 Dim panels As Control() = {Form.GetTabOneControlA, Form.GetTabOneControlB, Form.GetTabOneControlC, Form.GetTabThreeControl, Form.GetTabFiveControl}
+                 Dim tabs As TabControl = CType(Form.LocalMediaTabControl.Parent.Parent, TabControl)
+                 Dim panels As Control() = {Form.MediaInfoPanelA, Form.MediaInfoPanelB, Form.MediaInfoPanelC, Form.PackagesInfoPanel, Form.DevicesInfoPanel}
                  For Each shown As KeyValuePair(Of Integer, String) In {New KeyValuePair(Of Integer, String)(1, "11100"),
                                                                         New KeyValuePair(Of Integer, String)(3, "00010"),
                                                                         New KeyValuePair(Of Integer, String)(5, "00001"),
                                                                         New KeyValuePair(Of Integer, String)(2, "00000")}
                      tabs.SelectedIndex = shown.Key
-                     Assert.Equal(shown.Key Mod 2 = 1, Form.GetInfoPanel.Visible)
+                     Assert.Equal(shown.Key Mod 2 = 1, Form.InfoPanel.Visible)
                      Assert.Equal(shown.Value, String.Concat(panels.Select(Function(p) If(p.Visible, "1", "0"))))
                  Next
              End Sub)
@@ -93,8 +93,8 @@ Public Class DeviceTests
     Public Sub WithoutCompositionTheStripsUseTheSystemLook()
         OnUi(Sub()
                  Send(&H31E, 0)
-                 Assert.Equal(ToolStripRenderMode.System, Form.GetUpperToolStrip.RenderMode)
-                 Assert.Equal(ToolStripRenderMode.System, Form.GetLowerToolStrip.RenderMode)
+                 Assert.Equal(ToolStripRenderMode.System, Form.UpperToolStrip.RenderMode)
+                 Assert.Equal(ToolStripRenderMode.System, Form.LowerToolStrip.RenderMode)
              End Sub)
     End Sub
 

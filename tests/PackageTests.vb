@@ -19,16 +19,16 @@ Public Class PackageTests
     End Function
 
     Private Function IconColor(ByVal item As ListViewItem) As Integer
-        Return CType(Form.GetSmallImages.Images(item.ImageIndex), Drawing.Bitmap).GetPixel(8, 8).ToArgb()
+        Return CType(Form.SmallImages.Images(item.ImageIndex), Drawing.Bitmap).GetPixel(8, 8).ToArgb()
     End Function
 
     <Fact>
     Public Sub ImportCopiesEveryChosenFile()
         OnUi(Sub()
                  Dim source As String = Path.Combine(Root, "in")
-                 Choose(Form.GetSecondImportDialog, MakePackage(source, "p.zip", "Title=P", False), MakeFile(source, "notes.txt"))
-                 Assert.Equal("Importing packages...", Form.GetStatusLabel.Text)
-                 RunUntil(Function() Form.GetMainListView.Items.Count = 1 AndAlso Form.GetStatusLabel.Text = "Ready")
+                 Choose(Form.PackageImportDialog, MakePackage(source, "p.zip", "Title=P", False), MakeFile(source, "notes.txt"))
+                 Assert.Equal("Importing packages...", Form.StatusLabel.Text)
+                 RunUntil(Function() Form.LocalPackageListView.Items.Count = 1 AndAlso Form.StatusLabel.Text = "Ready")
                  Assert.True(File.Exists(Path.Combine(Packages, "notes.txt")))
              End Sub)
     End Sub
@@ -41,13 +41,13 @@ Public Class PackageTests
                  MakePackage(Packages, "b.zip", "Title=Beta" & vbLf & "Description=No icon", False)
                  MakePackage(Packages, "c.zip", Nothing, False)
                  MakePackage("/PACKAGE", "d.zip", "Title=Delta", False)
-                 Form.GetRefreshButton.PerformClick()
-                 Dim items = Form.GetMainListView.Items.Cast(Of ListViewItem).OrderBy(Function(i) i.SubItems(2).Text).ToList()
+                 Form.RefreshButton.PerformClick()
+                 Dim items = Form.LocalPackageListView.Items.Cast(Of ListViewItem).OrderBy(Function(i) i.SubItems(2).Text).ToList()
                  Assert.Equal({"Alpha", "Beta", ""}, items.Select(Function(i) i.Text))
                  Assert.Equal({"First one", "No icon"}, items.Take(2).Select(Function(i) i.SubItems(1).Text))
                  Assert.Equal(Drawing.Color.Red.ToArgb(), IconColor(items(0)))
                  Assert.NotEqual(Drawing.Color.Red.ToArgb(), IconColor(items(1)))
-                 Assert.Equal("Delta", Form.GetSideListView.Items(0).Text)
+                 Assert.Equal("Delta", Form.DevicePackageListView.Items(0).Text)
              End Sub)
     End Sub
 
@@ -57,17 +57,17 @@ Public Class PackageTests
                  Device("attach")
                  MakePackage(Packages, "a.zip", "Title=Alpha", False)
                  MakePackage("/PACKAGE", "d.zip", "Title=Delta", False)
-                 Form.GetRefreshButton.PerformClick()
-                 Assert.False(ClickMenu(Form.GetMainListView, Form.GetDeleteMenuItem))
+                 Form.RefreshButton.PerformClick()
+                 Assert.False(ClickMenu(Form.LocalPackageListView, Form.CopyPackagesToDeviceMenuItem))
 
-                 SelectAll(Form.GetMainListView)
-                 Assert.True(ClickMenu(Form.GetMainListView, Form.GetDeleteMenuItem))
-                 Assert.True(Form.GetDeleteMenuItem.Available)
-                 Assert.False(Form.GetRenameMenuItem.Available)
-                 SelectAll(Form.GetSideListView)
-                 Assert.True(ClickMenu(Form.GetSideListView, Form.GetRenameMenuItem))
-                 Assert.False(Form.GetDeleteMenuItem.Available)
-                 Assert.True(Form.GetRenameMenuItem.Available)
+                 SelectAll(Form.LocalPackageListView)
+                 Assert.True(ClickMenu(Form.LocalPackageListView, Form.CopyPackagesToDeviceMenuItem))
+                 Assert.True(Form.CopyPackagesToDeviceMenuItem.Available)
+                 Assert.False(Form.CopyPackagesToLocalMenuItem.Available)
+                 SelectAll(Form.DevicePackageListView)
+                 Assert.True(ClickMenu(Form.DevicePackageListView, Form.CopyPackagesToLocalMenuItem))
+                 Assert.False(Form.CopyPackagesToDeviceMenuItem.Available)
+                 Assert.True(Form.CopyPackagesToLocalMenuItem.Available)
                  RunUntil(Function() File.Exists("/PACKAGE/a.zip") AndAlso File.Exists(Path.Combine(Packages, "d.zip")))
              End Sub)
     End Sub
@@ -78,16 +78,16 @@ Public Class PackageTests
                  Device("attach")
                  Dim local As String = MakePackage(Packages, "a.zip", "Title=Alpha", False)
                  Dim remote As String = MakePackage("/PACKAGE", "d.zip", "Title=Delta", False)
-                 Form.GetRefreshButton.PerformClick()
-                 SelectAll(Form.GetMainListView)
-                 Assert.True(ClickMenu(Form.GetMainListView, Form.GetPasteMenuItem))
+                 Form.RefreshButton.PerformClick()
+                 SelectAll(Form.LocalPackageListView)
+                 Assert.True(ClickMenu(Form.LocalPackageListView, Form.DeletePackagesMenuItem))
                  Assert.False(File.Exists(local))
-                 Assert.Empty(Form.GetMainListView.Items)
+                 Assert.Empty(Form.LocalPackageListView.Items)
 
-                 SelectAll(Form.GetSideListView)
-                 Raise(Form.GetSideListView, "OnKeyDown", New KeyEventArgs(Keys.Delete))
+                 SelectAll(Form.DevicePackageListView)
+                 Raise(Form.DevicePackageListView, "OnKeyDown", New KeyEventArgs(Keys.Delete))
                  Assert.False(File.Exists(remote))
-                 Assert.Empty(Form.GetSideListView.Items)
+                 Assert.Empty(Form.DevicePackageListView.Items)
              End Sub)
     End Sub
 
@@ -96,16 +96,16 @@ Public Class PackageTests
         OnUi(Sub()
                  Device("attach")
                  Dim local As String = MakePackage(Root, "a.zip", "Title=Alpha", False)
-                 Form.GetRefreshButton.PerformClick()
+                 Form.RefreshButton.PerformClick()
                  Dim drop As New DragEventArgs(New DataObject("LocalPackages", New List(Of String) From {local}), 0, 0, 0, DragDropEffects.Copy, DragDropEffects.None)
-                 Raise(Form.GetSideListView, "OnDragEnter", drop)
+                 Raise(Form.DevicePackageListView, "OnDragEnter", drop)
                  Assert.Equal(DragDropEffects.Copy, drop.Effect)
-                 Raise(Form.GetSideListView, "OnDragDrop", drop)
-                 RunUntil(Function() Form.GetSideListView.Items.Count = 1)
+                 Raise(Form.DevicePackageListView, "OnDragDrop", drop)
+                 RunUntil(Function() Form.DevicePackageListView.Items.Count = 1)
 
                  For Each data As DataObject In {New DataObject("DevicePackages", New List(Of String)), New DataObject(DataFormats.FileDrop, {local})}
                      Dim refused As New DragEventArgs(data, 0, 0, 0, DragDropEffects.Copy, DragDropEffects.Copy)
-                     Raise(Form.GetSideListView, "OnDragEnter", refused)
+                     Raise(Form.DevicePackageListView, "OnDragEnter", refused)
                      Assert.Equal(DragDropEffects.None, refused.Effect)
                  Next
              End Sub)

@@ -9,7 +9,7 @@ Public Class StartTests
                  Next
                  Assert.True(Directory.Exists(Packages))
                  Assert.Contains("<Settings>", File.ReadAllText("Settings.xml"))
-                 Assert.False(Form.GetTenthGroupBox.Enabled)
+                 Assert.False(Form.DeviceMediaGroupBox.Enabled)
              End Sub)
     End Sub
 
