@@ -20,7 +20,7 @@ Partial Public NotInheritable Class MainForm
         ImportMediaButton = New Button With {.Text = StringTable.GetString(-151340012), .AutoSize = True}
         AddHandler ImportMediaButton.Click, Sub() MediaImportDialog.ShowDialog()
         ImportPackagesButton = New Button With {.Text = StringTable.GetString(-151340013), .AutoSize = True}
-        AddHandler ImportPackagesButton.Click, AddressOf ShowImportDialog
+        AddHandler ImportPackagesButton.Click, AddressOf ShowPackageImportDialog
         RefreshButton = New Button With {.Text = StringTable.GetString(-151340014), .AutoSize = True}
         AddHandler RefreshButton.Click, Sub() ScanDrives()
         Dim buttons As New FlowLayoutPanel With {.Dock = DockStyle.Fill}
@@ -45,20 +45,20 @@ Partial Public NotInheritable Class MainForm
 
         ' The media lists' menu.
         PlayMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340015), Nothing, AddressOf AddSelectedToPlaylist)
-        CopyMediaToDeviceMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedToSubfolders)
-        CopyMediaToLocalMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedToMainFolders)
-        DeleteMediaMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedFiles)
+        CopyMediaToDeviceMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedMediaToDevice)
+        CopyMediaToLocalMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedMediaToLocal)
+        DeleteMediaMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedMedia)
         MediaContextMenu = New ContextMenuStrip(components)
         MediaContextMenu.Items.AddRange(New ToolStripItem() {PlayMenuItem, CopyMediaToDeviceMenuItem, CopyMediaToLocalMenuItem, DeleteMediaMenuItem})
-        AddHandler MediaContextMenu.Opening, AddressOf ValidateTabVisibility
+        AddHandler MediaContextMenu.Opening, AddressOf PrepareContextMenu
 
         ' The package lists' menu.
         CopyPackagesToDeviceMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340016), Nothing, AddressOf CopySelectedToRemote)
         CopyPackagesToLocalMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340017), Nothing, AddressOf CopySelectedToLocal)
-        DeletePackagesMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedFiles2)
+        DeletePackagesMenuItem = New ToolStripMenuItem(StringTable.GetString(-151340018), Nothing, AddressOf DeleteSelectedPackages)
         PackageContextMenu = New ContextMenuStrip(components)
         PackageContextMenu.Items.AddRange(New ToolStripItem() {CopyPackagesToDeviceMenuItem, CopyPackagesToLocalMenuItem, DeletePackagesMenuItem})
-        AddHandler PackageContextMenu.Opening, AddressOf ValidateTabVisibility
+        AddHandler PackageContextMenu.Opening, AddressOf PrepareContextMenu
 
         ' The six media lists: three of the computer, three of the device.
         LocalVideoListView = New ListView
@@ -72,18 +72,18 @@ Partial Public NotInheritable Class MainForm
             list.Dock = DockStyle.Fill
             list.AllowDrop = True
             list.ContextMenuStrip = MediaContextMenu
-            AddHandler list.DoubleClick, AddressOf AddAllItemsToPlaylist
-            AddHandler list.KeyDown, AddressOf DeleteOnKeyDown
+            AddHandler list.DoubleClick, AddressOf AddSelectedOnDoubleClick
+            AddHandler list.KeyDown, AddressOf DeleteMediaOnKeyDown
         Next
         For Each list As ListView In {LocalVideoListView, LocalMusicListView, LocalPicturesListView}
-            AddHandler list.ItemDrag, AddressOf BeginItemDrag
-            AddHandler list.DragEnter, AddressOf UpdateDragEffect
-            AddHandler list.DragDrop, AddressOf DropIntoMainFolders
+            AddHandler list.ItemDrag, AddressOf BeginLocalMediaDrag
+            AddHandler list.DragEnter, AddressOf AcceptDragIntoLocalMedia
+            AddHandler list.DragDrop, AddressOf DropIntoLocalMedia
         Next
         For Each list As ListView In {DeviceVideoListView, DeviceMusicListView, DevicePicturesListView}
-            AddHandler list.ItemDrag, AddressOf BeginSecondListDrag
-            AddHandler list.DragEnter, AddressOf UpdateSecondListDragEffect
-            AddHandler list.DragDrop, AddressOf DropIntoSubfolders
+            AddHandler list.ItemDrag, AddressOf BeginDeviceMediaDrag
+            AddHandler list.DragEnter, AddressOf AcceptDragIntoDeviceMedia
+            AddHandler list.DragDrop, AddressOf DropIntoDeviceMedia
         Next
         LocalVideoTabPage = NewPage(-151340008, LocalVideoListView)
         LocalMusicTabPage = NewPage(-151340009, LocalMusicListView)
@@ -133,15 +133,15 @@ Partial Public NotInheritable Class MainForm
 
         ' Dialogs, workers, the serial port and the transfers.
         MediaImportDialog = New OpenFileDialog With {.Multiselect = True}
-        AddHandler MediaImportDialog.FileOk, AddressOf StartImportWorker
+        AddHandler MediaImportDialog.FileOk, AddressOf StartMediaImport
         MediaImportWorker = New System.ComponentModel.BackgroundWorker
-        AddHandler MediaImportWorker.DoWork, AddressOf ImportDroppedFiles
-        AddHandler MediaImportWorker.RunWorkerCompleted, AddressOf ShowImportComplete
+        AddHandler MediaImportWorker.DoWork, AddressOf ImportMediaFiles
+        AddHandler MediaImportWorker.RunWorkerCompleted, AddressOf ShowMediaImportComplete
         PackageImportDialog = New OpenFileDialog With {.Multiselect = True}
-        AddHandler PackageImportDialog.FileOk, AddressOf StartSecondImportWorker
+        AddHandler PackageImportDialog.FileOk, AddressOf StartPackageImport
         PackageImportWorker = New System.ComponentModel.BackgroundWorker
-        AddHandler PackageImportWorker.DoWork, AddressOf ImportSelectedFiles
-        AddHandler PackageImportWorker.RunWorkerCompleted, AddressOf ShowSecondImportComplete
+        AddHandler PackageImportWorker.DoWork, AddressOf ImportPackageFiles
+        AddHandler PackageImportWorker.RunWorkerCompleted, AddressOf ShowPackageImportComplete
         SerialPort = New System.IO.Ports.SerialPort(components)
         TransferForm = New TransferForm With {.Owner = Me}
         AddHandler TransferForm.QueueEmptied, Sub() ScanDrives()
@@ -167,7 +167,7 @@ Partial Public NotInheritable Class MainForm
                                        .SmallImageList = SmallImages, .ContextMenuStrip = PackageContextMenu}
         list.Columns.Add(StringTable.GetString(-151340019), 200)
         list.Columns.Add(StringTable.GetString(-151340020), 300)
-        AddHandler list.KeyDown, AddressOf DeleteOnDeleteKey
+        AddHandler list.KeyDown, AddressOf DeletePackagesOnKeyDown
         Return list
     End Function
 

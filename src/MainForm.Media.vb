@@ -27,7 +27,7 @@ Partial Public NotInheritable Class MainForm
     ''' RunWorkerAsync throws InvalidOperationException if the worker is still busy from an earlier
     ''' import.
     ''' </summary>
-    Private Sub StartImportWorker(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub StartMediaImport(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         SetProgress(StringTable.GetString(-151324964), 0, StringTable.GetString(-151324950))
         MediaImportWorker.RunWorkerAsync()
     End Sub
@@ -37,7 +37,7 @@ Partial Public NotInheritable Class MainForm
     ''' "Clip.WAV" gives ".wav", so the table entries only match in lowercase. Files with any other
     ''' extension are skipped without notice.
     ''' </summary>
-    Private Sub ImportDroppedFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub ImportMediaFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         For Each file As String In MediaImportDialog.FileNames
             Select Case CType(Path.GetExtension(file), String).ToLower
                 Case StringTable.GetString(-151324936), StringTable.GetString(-151325181)
@@ -53,7 +53,7 @@ Partial Public NotInheritable Class MainForm
         Next
     End Sub
 
-    Private Sub ShowImportComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub ShowMediaImportComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         SetProgress(StringTable.GetString(-151325140), 0, StringTable.GetString(-151325135))
     End Sub
 
@@ -114,7 +114,7 @@ Partial Public NotInheritable Class MainForm
         Next
     End Sub
 
-    Private Sub AddAllItemsToPlaylist(sender As Object, e As System.EventArgs)
+    Private Sub AddSelectedOnDoubleClick(sender As Object, e As System.EventArgs)
         MediaPlayer.currentPlaylist.clear()
         ' sender must expose the property named by this entry, and it must yield ListViewItem
         ' objects; otherwise the late-bound call fails at run time.
@@ -123,9 +123,9 @@ Partial Public NotInheritable Class MainForm
         Next
     End Sub
 
-    Private Sub CopySelectedToSubfolders(sender As Object, e As System.EventArgs)
+    Private Sub CopySelectedMediaToDevice(sender As Object, e As System.EventArgs)
         Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
-        ' Selections from any list other than the three main lists enqueue nothing.
+        ' Selections from any list other than the three computer lists enqueue nothing.
         For Each itm As ListViewItem In selection.SelectedItems
             If selection Is LocalVideoListView Then
                 TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
@@ -137,7 +137,7 @@ Partial Public NotInheritable Class MainForm
         Next
     End Sub
 
-    Private Sub CopySelectedToMainFolders(sender As Object, e As System.EventArgs)
+    Private Sub CopySelectedMediaToLocal(sender As Object, e As System.EventArgs)
         Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
         For Each itm As ListViewItem In selection.SelectedItems
             If selection Is DeviceVideoListView Then
@@ -150,7 +150,7 @@ Partial Public NotInheritable Class MainForm
         Next
     End Sub
 
-    Private Sub DeleteSelectedFiles(sender As Object, e As System.EventArgs)
+    Private Sub DeleteSelectedMedia(sender As Object, e As System.EventArgs)
         Dim selection As ListView = CType(MediaContextMenu.SourceControl, ListView)
         ' The playlist is emptied first, so the player lets go of a file it is playing.
         MediaPlayer.currentPlaylist.clear()
@@ -162,7 +162,7 @@ Partial Public NotInheritable Class MainForm
         RefreshMediaLists()
     End Sub
 
-    Private Sub DeleteOnKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
+    Private Sub DeleteMediaOnKeyDown(sender As Object, e As System.Windows.Forms.KeyEventArgs)
         'Referenced when KeyDown Event (eg: Delete Key)
         If e.KeyCode = Keys.Delete Then
             MediaPlayer.currentPlaylist.clear()
@@ -175,11 +175,11 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Drags from the three main lists use the formats that UpdateSecondListDragEffect and
-    ''' DropIntoSubfolders test, so main items can only be dropped on the subfolder side. The keys
+    ''' Drags from the three computer lists use the formats that AcceptDragIntoDeviceMedia and
+    ''' DropIntoDeviceMedia test, so computer items can only be dropped on the device side. The keys
     ''' must match exactly or drops are refused.
     ''' </summary>
-    Private Sub BeginItemDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub BeginLocalMediaDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
         Dim paths As List(Of String) = New List(Of String)()
         For Each itm As ListViewItem In list.SelectedItems
             paths.Add(itm.SubItems(1).Text)
@@ -198,7 +198,7 @@ Partial Public NotInheritable Class MainForm
     ''' will receive the files. Any other data, including Explorer file drops, gets
     ''' DragDropEffects.None.
     ''' </summary>
-    Private Sub UpdateDragEffect(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub AcceptDragIntoLocalMedia(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325288)) Then
             LocalMediaTabControl.SelectedTab = LocalVideoTabPage
             e.Effect = DragDropEffects.Copy
@@ -213,10 +213,10 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub DropIntoMainFolders(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub DropIntoLocalMedia(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325288)) Then
-            ' GetData is late-bound here and yields the List(Of String) built in BeginItemDrag or
-            ' BeginSecondListDrag.
+            ' GetData is late-bound here and yields the List(Of String) built in
+            ' BeginLocalMediaDrag or BeginDeviceMediaDrag.
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325288))
                 TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoDirectory.FullName, Path.GetFileName(file)), True))
             Next
@@ -232,10 +232,10 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     ''' <summary>
-    ''' Mirror of BeginItemDrag. These formats are the ones UpdateDragEffect and DropIntoMainFolders
-    ''' accept.
+    ''' Mirror of BeginLocalMediaDrag. These formats are the ones AcceptDragIntoLocalMedia and
+    ''' DropIntoLocalMedia accept.
     ''' </summary>
-    Private Sub BeginSecondListDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
+    Private Sub BeginDeviceMediaDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
         Dim paths As List(Of String) = New List(Of String)()
         For Each itm As ListViewItem In list.SelectedItems
             paths.Add(itm.SubItems(1).Text)
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub UpdateSecondListDragEffect(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub AcceptDragIntoDeviceMedia(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
             DeviceMediaTabControl.SelectedTab = DeviceVideoTabPage
             e.Effect = DragDropEffects.Copy
@@ -264,7 +264,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub DropIntoSubfolders(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
+    Private Sub DropIntoDeviceMedia(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325068))
                 TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(file)), True))
@@ -280,7 +280,7 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub LoadPlaylistXml()
+    Private Sub LoadSettingsXml()
         Dim booXMLSettings As New XmlDocument()
         ' With no resolver, external DTDs and entities in the file are not fetched.
         booXMLSettings.XmlResolver = Nothing
@@ -308,7 +308,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
 
-    Private Sub ValidateTabVisibility(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub PrepareContextMenu(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         ' The menu opens only when the chained properties of sender give a nonzero count.
         ' Otherwise Opening is cancelled, so it never shows for an empty selection.
         If Not (CallByName(CallByName(CallByName(sender, StringTable.GetString(-151324996), CallType.Get), StringTable.GetString(-151325024), CallType.Get), StringTable.GetString(-151324984), CallType.Get) = 0) Then
@@ -325,41 +325,41 @@ Partial Public NotInheritable Class MainForm
         End If
     End Sub
 
-    Private Sub ShowImportDialog(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ShowPackageImportDialog(ByVal sender As Object, ByVal e As System.EventArgs)
         PackageImportDialog.ShowDialog()
     End Sub
 
-    Private Sub StartSecondImportWorker(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub StartPackageImport(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
         SetProgress(StringTable.GetString(-151325365), 0, StringTable.GetString(-151324950))
         PackageImportWorker.RunWorkerAsync()
     End Sub
 
-    Private Sub ImportSelectedFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub ImportPackageFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         For Each file As String In PackageImportDialog.FileNames
             ' Every chosen file goes to ImportDirectory whatever its extension.
             TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImportDirectory.FullName, Path.GetFileName(file)), True))
         Next
     End Sub
 
-    Private Sub ShowSecondImportComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub ShowPackageImportComplete(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
         SetProgress(StringTable.GetString(-151325140), 0, StringTable.GetString(-151325135))
     End Sub
 
-    Private Sub RefreshImageList()
+    Private Sub RefreshPackageLists()
         ' Images are cleared along with both views, so every entry is reloaded through
-        ' LoadZipEntry on each refresh.
+        ' LoadPackageItem on each refresh.
         SmallImages.Images.Clear()
         LocalPackageListView.Items.Clear()
         DevicePackageListView.Items.Clear()
 
         For Each imageFile As FileInfo In ImportDirectory.GetFiles(StringTable.GetString(-151325336))
-            ' The method on Items is called late-bound with whatever LoadZipEntry returns, so its
+            ' The method on Items is called late-bound with whatever LoadPackageItem returns, so its
             ' type must suit that method.
-            CallByName(LocalPackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
+            CallByName(LocalPackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadPackageItem(imageFile.FullName))
         Next
         If IncludeSubfolders Then
             For Each imageFile As FileInfo In ExtraImageDirectory.GetFiles(StringTable.GetString(-151325336))
-                CallByName(DevicePackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadZipEntry(imageFile.FullName))
+                CallByName(DevicePackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadPackageItem(imageFile.FullName))
             Next
         End If
     End Sub

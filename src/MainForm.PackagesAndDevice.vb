@@ -19,7 +19,7 @@ Partial Public NotInheritable Class MainForm
     ''' Reads the info entry and the icon of a zip package and returns a list item for it.
     ''' </summary>
     ''' <param name="filePath">Specifies the zip package.</param>
-    Private Function LoadZipEntry(ByVal filePath As String)
+    Private Function LoadPackageItem(ByVal filePath As String)
         Dim line As String
         Dim infoStream As New System.IO.MemoryStream
         Dim iconStream As IO.MemoryStream
@@ -100,7 +100,7 @@ Partial Public NotInheritable Class MainForm
 
 #Region " Delete Files "
 
-    Private Sub DeleteSelectedFiles2(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub DeleteSelectedPackages(ByVal sender As Object, ByVal e As EventArgs)
         ' SourceControl is the list the context menu was opened on, so one handler serves both
         ' lists.
         Dim list As ListView = CType(Me.PackageContextMenu.SourceControl, ListView)
@@ -110,16 +110,16 @@ Partial Public NotInheritable Class MainForm
             ' afterwards.
             IO.File.Delete(item.SubItems(2).Text)
         Next
-        Me.RefreshImageList()
+        Me.RefreshPackageLists()
     End Sub
 
-    Private Sub DeleteOnDeleteKey(ByVal sender As Object, ByVal e As KeyEventArgs)
+    Private Sub DeletePackagesOnKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs)
         If e.KeyCode = Keys.Delete Then
             ' sender is late-bound and must be a ListView for SelectedItems to resolve.
             For Each item As ListViewItem In sender.SelectedItems
                 IO.File.Delete(item.SubItems(2).Text)
             Next
-            Me.RefreshImageList()
+            Me.RefreshPackageLists()
         End If
     End Sub
 
@@ -217,7 +217,7 @@ Partial Public NotInheritable Class MainForm
         Next
         Me.RefreshFolderLists()
         Me.RefreshMediaLists()
-        Me.RefreshImageList()
+        Me.RefreshPackageLists()
     End Sub
 
     Private Sub RefreshFolderLists()
@@ -402,7 +402,7 @@ Partial Public NotInheritable Class MainForm
         If Not IO.File.Exists(StringTable.GetString(-151325227)) Then
             IO.File.WriteAllBytes(StringTable.GetString(-151325227), LocalizedResources.GetBinaryResource())
         End If
-        Me.LoadPlaylistXml()
+        Me.LoadSettingsXml()
         Me.ScanDrives()
     End Sub
 
@@ -424,7 +424,7 @@ Partial Public NotInheritable Class MainForm
     ''' <summary>
     ''' Closes the connections and saves the list of paths.
     ''' </summary>
-    Private Sub SaveDrivesAndClose(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub SaveLocationsAndClose(sender As Object, e As FormClosedEventArgs) Handles Me.FormClosed
         If Me.SerialPort.IsOpen Then
             Me.SerialPort.Close()
         End If
