@@ -5,15 +5,15 @@ Imports System.Runtime.InteropServices
 Partial Public NotInheritable Class MainForm
     Inherits System.Windows.Forms.Form
 
-    Dim IncludeSubfolders As Boolean
+    Dim DeviceAttached As Boolean
     Dim VideoDirectory As DirectoryInfo
     Dim AudioDirectory As DirectoryInfo
     Dim ImageDirectory As DirectoryInfo
-    Dim ImportDirectory As DirectoryInfo
-    Dim VideoSubDirectory As DirectoryInfo
-    Dim AudioSubDirectory As DirectoryInfo
-    Dim ImageSubDirectory As DirectoryInfo
-    Dim ExtraImageDirectory As DirectoryInfo
+    Dim PackageDirectory As DirectoryInfo
+    Dim DeviceVideoDirectory As DirectoryInfo
+    Dim DeviceAudioDirectory As DirectoryInfo
+    Dim DeviceImageDirectory As DirectoryInfo
+    Dim DevicePackageDirectory As DirectoryInfo
 
     ''' <summary>
     ''' shell32 ExtractIcon returns a native icon handle, or zero when the file has no icon at that
@@ -58,7 +58,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     ''' <summary>
-    ''' All six lists are cleared first. When IncludeSubfolders is False, the subfolder lists
+    ''' All six lists are cleared first. When DeviceAttached is False, the device lists
     ''' therefore stay empty rather than stale.
     ''' </summary>
     Private Sub RefreshMediaLists()
@@ -86,17 +86,17 @@ Partial Public NotInheritable Class MainForm
         For Each mediaFile In ImageDirectory.GetFiles(StringTable.GetString(-151325088))
             LocalPicturesListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
         Next
-        If IncludeSubfolders = True Then
-            For Each mediaFile In VideoSubDirectory.GetFiles(StringTable.GetString(-151325116))
+        If DeviceAttached = True Then
+            For Each mediaFile In DeviceVideoDirectory.GetFiles(StringTable.GetString(-151325116))
                 DeviceVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
             Next
-            For Each mediaFile In VideoSubDirectory.GetFiles(StringTable.GetString(-151325112))
+            For Each mediaFile In DeviceVideoDirectory.GetFiles(StringTable.GetString(-151325112))
                 DeviceVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
             Next
-            For Each mediaFile In AudioSubDirectory.GetFiles(StringTable.GetString(-151325092))
+            For Each mediaFile In DeviceAudioDirectory.GetFiles(StringTable.GetString(-151325092))
                 DeviceMusicListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
             Next
-            For Each mediaFile In ImageSubDirectory.GetFiles(StringTable.GetString(-151325088))
+            For Each mediaFile In DeviceImageDirectory.GetFiles(StringTable.GetString(-151325088))
                 DevicePicturesListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
             Next
         End If
@@ -128,11 +128,11 @@ Partial Public NotInheritable Class MainForm
         ' Selections from any list other than the three computer lists enqueue nothing.
         For Each itm As ListViewItem In selection.SelectedItems
             If selection Is LocalVideoListView Then
-                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(DeviceVideoDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
             ElseIf selection Is LocalMusicListView Then
-                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(DeviceAudioDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
             ElseIf selection Is LocalPicturesListView Then
-                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(itm.SubItems(1).Text, Path.Combine(DeviceImageDirectory.FullName, Path.GetFileName(itm.SubItems(1).Text)), True))
             End If
         Next
     End Sub
@@ -267,42 +267,42 @@ Partial Public NotInheritable Class MainForm
     Private Sub DropIntoDeviceMedia(sender As Object, ByVal e As System.Windows.Forms.DragEventArgs)
         If e.Data.GetDataPresent(StringTable.GetString(-151325068)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325068))
-                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(VideoSubDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(DeviceVideoDirectory.FullName, Path.GetFileName(file)), True))
             Next
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325062)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325062))
-                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(AudioSubDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(DeviceAudioDirectory.FullName, Path.GetFileName(file)), True))
             Next
         ElseIf e.Data.GetDataPresent(StringTable.GetString(-151325303)) Then
             For Each file As String In e.Data.GetData(StringTable.GetString(-151325303))
-                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImageSubDirectory.FullName, Path.GetFileName(file)), True))
+                TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(DeviceImageDirectory.FullName, Path.GetFileName(file)), True))
             Next
         End If
     End Sub
 
     Private Sub LoadSettingsXml()
-        Dim booXMLSettings As New XmlDocument()
+        Dim settingsXml As New XmlDocument()
         ' With no resolver, external DTDs and entities in the file are not fetched.
-        booXMLSettings.XmlResolver = Nothing
-        booXMLSettings.Load(StringTable.GetString(-151325227))
-        Dim intPathLinkRead As XmlNodeList = booXMLSettings.SelectNodes(StringTable.GetString(-151325209))
-        Dim intPathLinkDevRead As XmlNodeList = booXMLSettings.SelectNodes(StringTable.GetString(-151325420))
+        settingsXml.XmlResolver = Nothing
+        settingsXml.Load(StringTable.GetString(-151325227))
+        Dim locationNodes As XmlNodeList = settingsXml.SelectNodes(StringTable.GetString(-151325209))
+        Dim deviceNodes As XmlNodeList = settingsXml.SelectNodes(StringTable.GetString(-151325420))
 
-        Dim intPathVariable As XmlNode
-        Dim intPathDevVariable As XmlNode
+        Dim locationNode As XmlNode
+        Dim deviceNode As XmlNode
 
-        For Each intPathVariable In intPathLinkRead
+        For Each locationNode In locationNodes
             ' Location paths are de-duplicated, but device rows are not, so calling this again
             ' appends the same devices twice.
-            If Not (LocationComboBox.Items.Contains(intPathVariable.InnerText)) Then
-                LocationComboBox.Items.Add(intPathVariable.InnerText)
+            If Not (LocationComboBox.Items.Contains(locationNode.InnerText)) Then
+                LocationComboBox.Items.Add(locationNode.InnerText)
             End If
         Next
 
-        For Each intPathDevVariable In intPathLinkDevRead
+        For Each deviceNode In deviceNodes
             ' Each device node must have both child nodes. SelectSingleNode returns Nothing when
             ' one is missing, and .InnerText then throws.
-            DevicesListView.Items.Add(New ListViewItem(New String() {intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325392)).InnerText, intPathDevVariable.SelectSingleNode(StringTable.GetString(-151325381)).InnerText}))
+            DevicesListView.Items.Add(New ListViewItem(New String() {deviceNode.SelectSingleNode(StringTable.GetString(-151325392)).InnerText, deviceNode.SelectSingleNode(StringTable.GetString(-151325381)).InnerText}))
         Next
 
     End Sub
@@ -336,8 +336,8 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub ImportPackageFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         For Each file As String In PackageImportDialog.FileNames
-            ' Every chosen file goes to ImportDirectory whatever its extension.
-            TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(ImportDirectory.FullName, Path.GetFileName(file)), True))
+            ' Every chosen file goes to PackageDirectory whatever its extension.
+            TransferForm.TransferQueue.Enqueue(New FileTransfer(file, Path.Combine(PackageDirectory.FullName, Path.GetFileName(file)), True))
         Next
     End Sub
 
@@ -352,14 +352,14 @@ Partial Public NotInheritable Class MainForm
         LocalPackageListView.Items.Clear()
         DevicePackageListView.Items.Clear()
 
-        For Each imageFile As FileInfo In ImportDirectory.GetFiles(StringTable.GetString(-151325336))
+        For Each packageFile As FileInfo In PackageDirectory.GetFiles(StringTable.GetString(-151325336))
             ' The method on Items is called late-bound with whatever LoadPackageItem returns, so its
             ' type must suit that method.
-            CallByName(LocalPackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadPackageItem(imageFile.FullName))
+            CallByName(LocalPackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadPackageItem(packageFile.FullName))
         Next
-        If IncludeSubfolders Then
-            For Each imageFile As FileInfo In ExtraImageDirectory.GetFiles(StringTable.GetString(-151325336))
-                CallByName(DevicePackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadPackageItem(imageFile.FullName))
+        If DeviceAttached Then
+            For Each packageFile As FileInfo In DevicePackageDirectory.GetFiles(StringTable.GetString(-151325336))
+                CallByName(DevicePackageListView.Items, StringTable.GetString(-151336092), CallType.Method, LoadPackageItem(packageFile.FullName))
             Next
         End If
     End Sub

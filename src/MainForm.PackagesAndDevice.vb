@@ -9,7 +9,7 @@ Partial Public NotInheritable Class MainForm
     Private _rootPath As String
     Private _client As System.Net.Sockets.TcpClient
     Private _stream As System.Net.Sockets.NetworkStream
-    Private _driveFolderFour As System.IO.DirectoryInfo
+    Private _deviceDataDirectory As System.IO.DirectoryInfo
 
 #Region " Packages "
 
@@ -85,14 +85,14 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub CopySelectedToLocal(ByVal sender As Object, ByVal e As EventArgs)
         For Each item As ListViewItem In Me.DevicePackageListView.SelectedItems
-            ' The copy keeps the source file name inside the import folder.
-            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
+            ' The copy keeps the source file name inside the package folder.
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.PackageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
         Next
     End Sub
 
     Private Sub CopySelectedToRemote(ByVal sender As Object, ByVal e As EventArgs)
         For Each item As ListViewItem In Me.LocalPackageListView.SelectedItems
-            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(item.SubItems(2).Text, IO.Path.Combine(Me.DevicePackageDirectory.FullName, IO.Path.GetFileName(item.SubItems(2).Text)), True))
         Next
     End Sub
 
@@ -149,7 +149,7 @@ Partial Public NotInheritable Class MainForm
         ' The payload is the List(Of String) placed by the drag source, enumerated as plain paths.
         For Each t In CType(e.Data.GetData(StringTable.GetString(-151325652)), IEnumerable)
             Dim path As String = CStr(t)
-            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ImportDirectory.FullName, IO.Path.GetFileName(path)), True))
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.PackageDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
 
@@ -173,7 +173,7 @@ Partial Public NotInheritable Class MainForm
     Private Sub DropIntoRemote(ByVal sender As Object, ByVal e As DragEventArgs)
         For Each t In CType(e.Data.GetData(StringTable.GetString(-151325668)), IEnumerable)
             Dim path As String = CStr(t)
-            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.ExtraImageDirectory.FullName, IO.Path.GetFileName(path)), True))
+            Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.DevicePackageDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
 
@@ -191,12 +191,12 @@ Partial Public NotInheritable Class MainForm
             ' plain concatenation yields a path at the drive root.
             If IO.File.Exists(drive & StringTable.GetString(-151325633)) Then
                 Me._rootPath = drive
-                Me.IncludeSubfolders = True
-                Me.VideoSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325624)))
-                Me.AudioSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325603)))
-                Me.ImageSubDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325598)))
-                Me._driveFolderFour = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325584)))
-                Me.ExtraImageDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151323763)))
+                Me.DeviceAttached = True
+                Me.DeviceVideoDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325624)))
+                Me.DeviceAudioDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325603)))
+                Me.DeviceImageDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325598)))
+                Me._deviceDataDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151325584)))
+                Me.DevicePackageDirectory = New System.IO.DirectoryInfo(System.IO.Path.Combine(Me._rootPath, StringTable.GetString(-151323763)))
                 Me.DeviceFolderGroup.Enabled = True
                 Me.DeviceMediaGroupBox.Enabled = True
                 Me.CopyMediaToDeviceMenuItem.Enabled = True
@@ -207,7 +207,7 @@ Partial Public NotInheritable Class MainForm
                 Exit For
             Else
                 Me._rootPath = String.Empty
-                Me.IncludeSubfolders = False
+                Me.DeviceAttached = False
                 Me.DeviceFolderGroup.Enabled = False
                 Me.DeviceMediaGroupBox.Enabled = False
                 Me.CopyMediaToDeviceMenuItem.Enabled = False
@@ -222,8 +222,8 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub RefreshFolderLists()
         Me.FolderTreeView.Nodes.Clear()
-        If Me.IncludeSubfolders Then
-            For Each folder As IO.DirectoryInfo In Me._driveFolderFour.GetDirectories()
+        If Me.DeviceAttached Then
+            For Each folder As IO.DirectoryInfo In Me._deviceDataDirectory.GetDirectories()
                 Me.FolderTreeView.Nodes.Add(folder.Name)
             Next
         End If
@@ -394,8 +394,8 @@ Partial Public NotInheritable Class MainForm
         Me.VideoDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyVideos))
         Me.AudioDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyMusic))
         Me.ImageDirectory = New IO.DirectoryInfo(Environment.GetFolderPath(Environment.SpecialFolder.MyPictures))
-        Me.ImportDirectory = New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), StringTable.GetString(-151340001)))
-        For Each folder As IO.DirectoryInfo In {Me.VideoDirectory, Me.AudioDirectory, Me.ImageDirectory, Me.ImportDirectory}
+        Me.PackageDirectory = New IO.DirectoryInfo(IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), StringTable.GetString(-151340001)))
+        For Each folder As IO.DirectoryInfo In {Me.VideoDirectory, Me.AudioDirectory, Me.ImageDirectory, Me.PackageDirectory}
             folder.Create()
         Next
 
