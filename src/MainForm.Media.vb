@@ -39,7 +39,7 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Private Sub ImportMediaFiles(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
         For Each file As String In MediaImportDialog.FileNames
-            Select Case CType(Path.GetExtension(file), String).ToLower
+            Select Case Path.GetExtension(file).ToLower
                 Case StringTable.GetString(-151324936), StringTable.GetString(-151325181)
                     ' The destination keeps only the file name, e.g. "D:\in\a.avi" into "E:\Video"
                     ' gives "E:\Video\a.avi". Two sources with the same name map to the same
@@ -75,10 +75,10 @@ Partial Public NotInheritable Class MainForm
         For Each mediaFile In VideoDirectory.GetFiles(StringTable.GetString(-151325116))
             ' Column 1 holds the full path, which every play, copy, delete and drag handler reads.
             ' Image index 0, 1 or 2 marks the media type.
-            LocalVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+            LocalVideoListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 0))
         Next
         For Each mediaFile In VideoDirectory.GetFiles(StringTable.GetString(-151325112))
-            LocalVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+            LocalVideoListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 0))
         Next
         For Each mediaFile In AudioDirectory.GetFiles(StringTable.GetString(-151325092))
             LocalMusicListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
@@ -86,12 +86,12 @@ Partial Public NotInheritable Class MainForm
         For Each mediaFile In ImageDirectory.GetFiles(StringTable.GetString(-151325088))
             LocalPicturesListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 2))
         Next
-        If DeviceAttached = True Then
+        If DeviceAttached Then
             For Each mediaFile In DeviceVideoDirectory.GetFiles(StringTable.GetString(-151325116))
-                DeviceVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+                DeviceVideoListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 0))
             Next
             For Each mediaFile In DeviceVideoDirectory.GetFiles(StringTable.GetString(-151325112))
-                DeviceVideoListView.Items.Add(New ListViewItem((New String() {mediaFile.Name, mediaFile.FullName}), 0))
+                DeviceVideoListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 0))
             Next
             For Each mediaFile In DeviceAudioDirectory.GetFiles(StringTable.GetString(-151325092))
                 DeviceMusicListView.Items.Add(New ListViewItem(New String() {mediaFile.Name, mediaFile.FullName}, 1))
@@ -180,7 +180,7 @@ Partial Public NotInheritable Class MainForm
     ''' must match exactly or drops are refused.
     ''' </summary>
     Private Sub BeginLocalMediaDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
-        Dim paths As List(Of String) = New List(Of String)()
+        Dim paths As New List(Of String)
         For Each itm As ListViewItem In list.SelectedItems
             paths.Add(itm.SubItems(1).Text)
         Next
@@ -236,7 +236,7 @@ Partial Public NotInheritable Class MainForm
     ''' DropIntoLocalMedia accept.
     ''' </summary>
     Private Sub BeginDeviceMediaDrag(list As System.Windows.Forms.ListView, ByVal e As System.Windows.Forms.ItemDragEventArgs)
-        Dim paths As List(Of String) = New List(Of String)()
+        Dim paths As New List(Of String)
         For Each itm As ListViewItem In list.SelectedItems
             paths.Add(itm.SubItems(1).Text)
         Next
@@ -294,7 +294,7 @@ Partial Public NotInheritable Class MainForm
         For Each locationNode In locationNodes
             ' Location paths are de-duplicated, but device rows are not, so calling this again
             ' appends the same devices twice.
-            If Not (LocationComboBox.Items.Contains(locationNode.InnerText)) Then
+            If Not LocationComboBox.Items.Contains(locationNode.InnerText) Then
                 LocationComboBox.Items.Add(locationNode.InnerText)
             End If
         Next

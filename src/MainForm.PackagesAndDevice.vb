@@ -22,13 +22,12 @@ Partial Public NotInheritable Class MainForm
     Private Function LoadPackageItem(ByVal filePath As String)
         Dim line As String
         Dim infoStream As New System.IO.MemoryStream
-        Dim iconStream As IO.MemoryStream
+        Dim iconStream As New IO.MemoryStream
         Dim zip As ZipFile
         Dim reader As IO.StreamReader
         Dim title As String = Nothing
         Dim description As String = Nothing
         Dim iconName As String = Nothing
-        iconStream = New System.IO.MemoryStream
 
         zip = New ZipFile(filePath)
         Try
@@ -67,9 +66,8 @@ Partial Public NotInheritable Class MainForm
             ' point.
             zip.Dispose()
         End Try
-        ' The Long length converts to Boolean, so any non-zero size counts as true. With no icon
-        ' entry or an empty one, the zip file's associated shell icon is used.
-        If iconStream.Length Then
+        ' With no icon entry or an empty one, the zip file's associated shell icon is used.
+        If iconStream.Length > 0 Then
             Me.SmallImages.Images.Add(Image.FromStream(iconStream))
         Else
             Me.SmallImages.Images.Add(Icon.ExtractAssociatedIcon(filePath))
@@ -147,8 +145,7 @@ Partial Public NotInheritable Class MainForm
 
     Private Sub DropIntoLocal(ByVal sender As Object, ByVal e As DragEventArgs)
         ' The payload is the List(Of String) placed by the drag source, enumerated as plain paths.
-        For Each t In CType(e.Data.GetData(StringTable.GetString(-151325652)), IEnumerable)
-            Dim path As String = CStr(t)
+        For Each path As String In CType(e.Data.GetData(StringTable.GetString(-151325652)), IEnumerable)
             Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.PackageDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
@@ -171,8 +168,7 @@ Partial Public NotInheritable Class MainForm
     End Sub
 
     Private Sub DropIntoRemote(ByVal sender As Object, ByVal e As DragEventArgs)
-        For Each t In CType(e.Data.GetData(StringTable.GetString(-151325668)), IEnumerable)
-            Dim path As String = CStr(t)
+        For Each path As String In CType(e.Data.GetData(StringTable.GetString(-151325668)), IEnumerable)
             Call Me.TransferForm.TransferQueue.Enqueue(New FileTransfer(path, IO.Path.Combine(Me.DevicePackageDirectory.FullName, IO.Path.GetFileName(path)), True))
         Next
     End Sub
@@ -415,9 +411,8 @@ Partial Public NotInheritable Class MainForm
     ''' </summary>
     Private Sub ConfirmCloseIfConnected(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing
         If Me.SerialPort.IsOpen Or Me._client.Connected Then
-            Dim result As DialogResult = MessageBox.Show(StringTable.GetString(-151323880), StringTable.GetString(-151338087), MessageBoxButtons.YesNo)
             ' Answering No keeps the form open. The connections are closed only in FormClosed.
-            If result = DialogResult.No Then e.Cancel = True
+            If MessageBox.Show(StringTable.GetString(-151323880), StringTable.GetString(-151338087), MessageBoxButtons.YesNo) = DialogResult.No Then e.Cancel = True
         End If
     End Sub
 
@@ -458,7 +453,7 @@ Partial Public NotInheritable Class MainForm
         Select Case m.Msg
             Case &H31E
                 ' Desktop composition changed.
-                If CBool(DwmFrame.IsCompositionEnabled()) Then
+                If DwmFrame.IsCompositionEnabled() Then
                     DwmFrame.ExtendFrame(Me.Handle, New DwmFrame.GlassMargins(0, Me.UpperToolStrip.Height, 0, Me.LowerToolStrip.Height))
                     Me.UpperToolStrip.Renderer = New CustomToolStripRenderer
                     Me.LowerToolStrip.Renderer = New CustomToolStripRenderer
@@ -485,7 +480,7 @@ Partial Public NotInheritable Class MainForm
         If Me.UpperToolStrip.RenderMode = ToolStripRenderMode.Custom And e.Button = MouseButtons.Left Then
             ' Sending WM_NCLBUTTONDOWN with HTCAPTION (2) makes the window move as if its caption
             ' were dragged. This only happens while the custom glass renderer is active.
-            Me.DefWndProc(Message.Create(Me.Handle, &HA1S, New IntPtr(&H2S), IntPtr.Zero))
+            Me.DefWndProc(Message.Create(Me.Handle, &HA1, New IntPtr(&H2), IntPtr.Zero))
         End If
     End Sub
 
