@@ -62,7 +62,7 @@ Public MustInherit Class FormFixture
     End Sub
 
     Protected Shared Sub Device(ByVal action As String)
-        Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim folder As String = Path.GetDirectoryName(GetType(FormFixture).Assembly.Location)
         Do Until Directory.Exists(Path.Combine(folder, "stubs"))
             folder = Path.GetDirectoryName(folder.TrimEnd("/"c))
         Loop
